@@ -1,0 +1,22 @@
+Public Module StringCheck
+    Public Function GetByteCount(ByVal CheckString As String) As Integer
+        Dim Result As Integer
+        Dim Encoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
+        Result = Encoding.GetByteCount(CheckString)
+        Return Result
+    End Function
+
+    Public Function IsZenkaku(ByVal CheckString As String) As Boolean
+        If String.IsNullOrEmpty(CheckString) = True Then
+            Return False
+        Else
+            Dim bResult As Integer
+            Dim Encoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
+            bResult = Encoding.GetByteCount(CheckString)
+            If bResult = CheckString.Length * 2 Then
+                Return True
+            End If
+        End If
+        Return False
+    End Function
+End Module
