@@ -25,3 +25,18 @@ Public Class Alarm_Type
     End Sub
 
 End Class
+
+''' <summary>
+''' Finds the Alarm_Type row of ChangeValue in the alarm tables.
+''' </summary>
+Public Class AlarmTypeMatch
+    Public ChangeValue As Integer
+
+    Public Function MatchesType1(ByVal a As Alarm_Type) As Boolean
+        Return a._ChangeValue = ChangeValue
+    End Function
+
+    Public Function MatchesType2(ByVal a As Alarm_Type) As Boolean
+        Return a._ChangeValue = ChangeValue
+    End Function
+End Class

@@ -11,7 +11,7 @@ Partial Public Module ConvertMethod
 
         ' The segment-time decimal point needs both the segment's PNO_SEG_TMRT entry and the
         ' pattern's PNO_PV_DP_L1 base parameter.
-        Dim pno_seg_tmrt As Integer = GetParaIndexByName(ptn.PROG_SEG(segNo).paramInfo, New String() {"PNO_SEG_TMRT"})
+        Dim pno_seg_tmrt As Integer = GetParaIndexByName(ptn.PROG_SEG(segNo).paramInfo, "PNO_SEG_TMRT")
         Dim pno_pk1 As IL5A_PAR.ParameterInfomation = ptn.BaseParameter.Item("PNO_PV_DP_L1")
 
         ' When either is missing, the segment's decimal point is left as it was rather than being
@@ -53,20 +53,20 @@ Partial Public Module ConvertMethod
         ' A segment starts from the previous segment's target setpoint. Segment 0 has no previous
         ' segment, so it starts from the pattern's PNO_PTN_SSP1.
         If segNo <> 0 Then
-            index = GetParaIndexByName(ptn.PROG_SEG(segNo - 1).paramInfo, New String() {"PNO_SEG_TSP"})
+            index = GetParaIndexByName(ptn.PROG_SEG(segNo - 1).paramInfo, "PNO_SEG_TSP")
             If index = -1 Then Return Nothing
 
             ' Double.Parse uses the current culture and throws on empty or non-numeric data. Those
             ' cases are not turned into False.
             ssp2 = Double.Parse(ptn.PROG_SEG(segNo - 1).paramInfo(index).ParaData)
         Else
-            index = GetParaIndexByName(ptn.PROG_STAT.paramInfo, New String() {"PNO_PTN_SSP1"})
+            index = GetParaIndexByName(ptn.PROG_STAT.paramInfo, "PNO_PTN_SSP1")
             If index = -1 Then Return Nothing
 
             ssp2 = Double.Parse(ptn.PROG_STAT.paramInfo(index).ParaData)
         End If
 
-        index = GetParaIndexByName(ptn.PROG_SEG(segNo).paramInfo, New String() {"PNO_SEG_TSP"})
+        index = GetParaIndexByName(ptn.PROG_SEG(segNo).paramInfo, "PNO_SEG_TSP")
         If index = -1 Then Return Nothing
 
         ssp1 = Double.Parse(ptn.PROG_SEG(segNo).paramInfo(index).ParaData)
@@ -217,9 +217,9 @@ Partial Public Module ConvertMethod
             paraConv(i).dpType = i_DP          '10
             paraConv(i).DataSize = byteLen
 
-            ' Combo-type data is stored exactly as the host returned it. Every other type has
+            ' String-type data is stored exactly as the host returned it. Every other type has
             ' surrounding whitespace trimmed.
-            If i_Type <> IL5A_Host.TE_PARA_TYPE.type_cmb Then
+            If i_Type <> IL5A_Host.TE_PARA_TYPE.type_STRING Then
                 paraConv(i).Data = Data.Trim()
             End If
 
@@ -363,6 +363,14 @@ Partial Public Module ConvertMethod
 #Region "For Func_PRM_DREG"
 
     ''' <summary>
+    ''' lData indexes of the CALEFF registers of groups 1 and 3.
+    ''' </summary>
+    Public Enum GRegNo
+        G01_CALEFF_number = 493
+        G03_CALEFF_number = 693
+    End Enum
+
+    ''' <summary>
     ''' Convertor Table for Parameter K
     ''' </summary>
     Public Structure DConverterInfo
@@ -382,6 +390,17 @@ Partial Public Module ConvertMethod
         ''' The KeyName
         ''' </summary>
         Public KeyName As String
+
+        ''' <summary>
+        ''' True for the conversion-table row of the old register DREG.
+        ''' </summary>
+        Public Function IsReferedFromUTAConvTable(ByVal info As ConverterInfo) As Boolean
+            Return info.DRegNo = Me.DREG
+        End Function
+
+        Public Function FindD(ByVal info As ConverterInfo_UT3x) As Boolean
+            Return info.DRegNo = Me.DREG
+        End Function
     End Structure
 
 

@@ -220,7 +220,7 @@ Partial Public Module ConvertMethod
     ' 引数        : SystemData    : Inportデータ
     '               IsWriteALL    : 全てのシステムデータパラメータを書き込む場合、Trueをセットする
     '************************************************************************
-    Public Sub WriteSystemDataToDLL(ByVal SystemData As IL5A_Host.L5A_DataSystem, ByVal IsWriteALL As Boolean)
+    Public Sub WriteSystemDataToDLL(ByVal SystemData As IL5A_Host.L5A_DataSystem, Optional ByVal IsWriteALL As Boolean = True)
         Dim PARAVER As String = SystemData.PARA_VER
         Dim i, keyIndex As Integer
 
@@ -500,7 +500,7 @@ Partial Public Module ConvertMethod
         ' 変換元データの状況より変換方法が変わる物を処理
 
         '---< 検索対象のインデックスを取得 >---
-        Index = UTAConvTable.FindIndex(Function(value As ConverterInfo) value.No = ParaInfo.paraKeyName)
+        Index = UTAConvTable.FindIndex(Function(value As ConverterInfo) value.KeyName = ParaInfo.paraKeyName)
 
         ' If the key name is not in the table, no conversion runs. sv_String stays empty and still
         ' goes through the formatting step below.
@@ -621,7 +621,7 @@ Partial Public Module ConvertMethod
         ' 変換元データの状況より変換方法が変わる物を処理
 
         '---< 検索対象のインデックスを取得 >---
-        Index = UTAConvTable_UT3X.FindIndex(Function(value As ConverterInfo_UT3x) value.No = ParaInfo.paraKeyName)
+        Index = UTAConvTable_UT3X.FindIndex(Function(value As ConverterInfo_UT3x) value.KeyName = ParaInfo.paraKeyName)
 
         If Index <> -1 Then
 

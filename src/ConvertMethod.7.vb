@@ -263,9 +263,8 @@ Partial Public Module ConvertMethod
         For i As Integer = 0 To TS_PAR.Length - 1
             ' The lambda captures this per-iteration copy rather than the loop variable.
             Dim KeyIndex As Integer = i
-            ' No is read only after Set_TS_PARAMETER_TABLEs has been given the key names. A key
-            ' with no table row is skipped.
-            TBL_IDX = ConvTable.FindIndex(Function(p) p.NewParameterNo = TS_PAR(KeyIndex).No)
+            ' Rows are matched by key name. A key with no table row is skipped.
+            TBL_IDX = ConvTable.FindIndex(Function(p) p.KeyName = TS_PAR(KeyIndex).KeyName)
 
             If TBL_IDX <> -1 Then
                 ' Errors reported by Change_OT go into a new list that is discarded, so they never

@@ -800,10 +800,10 @@ Partial Public Module ConvertMethod
 
                 ts_pattern_table_count = i
 
-                ' Each ConvTable row is matched by Number to the zero-based position in
-                ' paraNameList, not by name.
+                ' Each ConvTable row is matched by the key name requested at this position of
+                ' paraNameList.
                 Dim AlarmIndexNum As Integer = ConvTable.FindIndex(Function(convinfo As ConverterInfo_PTN) _
-                                                                      convinfo.Number = ts_pattern_table_count)
+                                                                      convinfo.KeyName = paraNameList(ts_pattern_table_count))
 
                 If AlarmIndexNum <> -1 Then
                     TS_Para_Table(i).Data = _OldData.lData(ConvTable(AlarmIndexNum).DRegNo).ToString

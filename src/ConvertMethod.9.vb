@@ -397,7 +397,7 @@ Partial Public Module ConvertMethod
         Dim ret As Integer = -1
 
         ' Returns the first matching entry, or -1 when there is none.
-        ret = Array.FindIndex(Of IL5A_PAR.ParameterInfomation)(paraList, Function(x) x.KeyName = keyName)
+        ret = Array.FindIndex(Of IL5A_PAR.ParameterInfomation)(paraList, Function(x) x.paraKeyName = keyName)
 
         Return ret
     End Function

@@ -250,4 +250,15 @@ Module DReg_Rechange
         End Sub
     End Class
 
+    ''' <summary>
+    ''' Finds the Dregster_Rechange entry of Dreg_No.
+    ''' </summary>
+    Friend Class DReg_Info
+        Public Dreg_No As Integer
+
+        Public Function IsExistByDreg(ByVal d As Dregster_Rechange) As Boolean
+            Return d._DregNo = Dreg_No
+        End Function
+    End Class
+
 End Module

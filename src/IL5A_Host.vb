@@ -946,9 +946,8 @@ Public Interface IL5A_Host
         Public Function Save(ByVal Path As String) As Boolean
             Dim flg As Boolean
             If File.Exists(Path) Then
-                ' The deletion is permanent and bypasses the recycle bin. With OnlyErrorDialogs, a
-                ' failure can show a dialog before the exception is raised.
-                My.Computer.FileSystem.DeleteFile(Path, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                ' The deletion is permanent and bypasses the recycle bin.
+                My.Computer.FileSystem.DeleteFile(Path)
             End If
             ' LCID is refreshed before the copy is made. The saved file therefore always carries
             ' the current UI culture, overwriting any LCID set or loaded earlier.
@@ -2231,5 +2230,8 @@ Public Interface IL5A_Host
     Function PTN_GetSelectionName(ByVal pno As Integer, ByVal sno As Integer, ByRef Item As String, ByRef dispselection As String, Optional ByVal DLLVersion As String = "", Optional ByVal IsNoLimit As Boolean = False, Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean
     Function PTN_IsNotLimitPara(ByVal pno As Integer, ByVal pData As String, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean
     Function PTN_GetLimitValue(ByVal pno As Integer, ByRef pUpper As Double, ByRef pLower As Double, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean
+    Function LadderProgramCheck(ByRef LadderData As IL5A_LAD.L5A_DataLadder, ByVal ladDataSystem As L5A_DataSystem) As Boolean
+    Sub SetDLLTypeByType(ByVal setDLLType As DLLType, Optional ByVal isDefaultDLL As Boolean = True)
+    Sub CommitPattrnDataToDLL()
 
 End Interface

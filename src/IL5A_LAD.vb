@@ -215,9 +215,7 @@ Public Interface IL5A_LAD
             'ファイル存在確認
             If IO.File.Exists(path) Then
                 ' ファイルを削除
-                My.Computer.FileSystem.DeleteFile(path, _
-                        FileIO.UIOption.OnlyErrorDialogs, _
-                        FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(path)
 
             End If
 

@@ -240,7 +240,7 @@ Public Interface IL5A_PAR
         ''' </summary>
         Public Function Save(ByVal Path As String) As Boolean
             If IO.File.Exists(Path) Then
-                My.Computer.FileSystem.DeleteFile(Path, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(Path)
             End If
 
             Dim objWriter As IO.StreamWriter = Nothing

@@ -162,6 +162,18 @@ Partial Public Interface IL5A_STP
         End Property
 
         ''' <summary>
+        ''' Default access by key, the same as Parameter(KeyName).
+        ''' </summary>
+        Default Public Property Item(ByVal KeyName As String) As IL5A_PAR.ParameterInfomation
+            Get
+                Return Parameter(KeyName)
+            End Get
+            Set(ByVal value As IL5A_PAR.ParameterInfomation)
+                Parameter(KeyName) = value
+            End Set
+        End Property
+
+        ''' <summary>
         ''' Setting the whole array replaces the keyed entries, so after loading from XML the keys
         ''' and their order follow the file, not KeyNames.
         ''' </summary>
@@ -403,11 +415,11 @@ Partial Public Interface IL5A_STP
 
         ''' <summary>
         ''' The existing file is deleted before writing, so a failed write returns False without the
-        ''' old contents. DeleteFile may show a dialog when the delete fails.
+        ''' old contents.
         ''' </summary>
         Public Function Save(ByVal Path As String) As Boolean
             If IO.File.Exists(Path) Then
-                My.Computer.FileSystem.DeleteFile(Path, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(Path)
             End If
 
             Dim RetBool As Boolean = False

@@ -395,9 +395,7 @@ Public Class L5A_FileInfo
         ' sits outside the Try, so an error from it reaches the caller as an exception rather than
         ' as False.
         If System.IO.File.Exists(Path) Then
-            My.Computer.FileSystem.DeleteFile(Path, _
-                                              FileIO.UIOption.OnlyErrorDialogs, _
-                                              FileIO.RecycleOption.DeletePermanently)
+            My.Computer.FileSystem.DeleteFile(Path)
         End If
         Dim StrWrite As System.IO.StreamWriter = Nothing
         Try

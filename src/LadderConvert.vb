@@ -1,7 +1,7 @@
 Imports System.IO
 
 Imports jp.co.welbetor.[is].UTAConv.LAD_Base
-Imports jp.co.welbetor.[is].UTAConv.IL5A_LAD
+Imports LadderClass = jp.co.welbetor.[is].UTAConv.IL5A_LAD.LadderClass
 
 ''' <summary>
 ''' Paths, converters and folder info live in module-level fields, so every call replaces the values

@@ -1,4 +1,4 @@
-Imports jp.co.welbetor.localize.pb.cle.L5A_Obj
+Imports L5A_DataParameter = jp.co.welbetor.[is].UTAConv.IL5A_PAR.L5A_DataParameter
 Imports IND.co.sysaza.PBTransfer.PRM
 Imports System.Runtime.InteropServices.Marshal
 
@@ -785,7 +785,7 @@ Partial Public Class MDIParent
     ''' Only numeric text is changed, and every comma becomes a period, so "1,5" gives "1.5".
     ''' IsNumeric follows the current culture. Non-numeric text is returned as is.
     ''' </summary>
-    Public Function ExGlobalNumberToPeriodNumber(ByVal DataValue As String) As String
+    Public Function ExGlobalNumberToPeriodNumber(ByVal DataValue As String) As String Implements IL5A_Host.ExGlobalNumberToPeriodNumber
         If Not IsNumeric(DataValue) Then
             Return DataValue
         End If
@@ -797,7 +797,7 @@ Partial Public Class MDIParent
     ''' Every period becomes the current culture's decimal separator. Under a comma-decimal
     ''' culture, "1.5" gives "1,5". Non-numeric text is returned as is.
     ''' </summary>
-    Public Function ExPeriodNumberToGlobalNumber(ByVal DataValue As String) As String
+    Public Function ExPeriodNumberToGlobalNumber(ByVal DataValue As String) As String Implements IL5A_Host.ExPeriodNumberToGlobalNumber
         If Not IsNumeric(DataValue) Then
             Return DataValue
         End If

@@ -1,5 +1,5 @@
 Imports jp.co.welbetor.ia.eng.UTATools
-Imports jp.co.welbetor.ia.eng.UTATools.IL5A_Host
+Imports DLLType = jp.co.welbetor.[is].UTAConv.IL5A_Host.DLLType, TE_PARA_AREA = jp.co.welbetor.[is].UTAConv.IL5A_Host.TE_PARA_AREA, TE_PARA_DP = jp.co.welbetor.[is].UTAConv.IL5A_Host.TE_PARA_DP, TS_PARAMETER_TABLE = jp.co.welbetor.[is].UTAConv.IL5A_Host.TS_PARAMETER_TABLE, NeptuneResource = jp.co.welbetor.[is].UTAConv.IL5A_Host.NeptuneResource, SelectionItem = jp.co.welbetor.[is].UTAConv.IL5A_Host.SelectionItem
 
 Partial Public Class MDIParent
     Inherits System.Windows.Forms.Form
@@ -10,7 +10,7 @@ Partial Public Class MDIParent
     ''' returns False only when the name, type or details lookup fails. It returns True even when no
     ''' index yields an entry, and then Items is Nothing.
     ''' </summary>
-    Public Function PAR_GetALLSelectionNamesByName(ByVal pName As String, ByRef Items As SelectionItem(), Optional ByVal DLLVersion As String = "", Optional ByVal IsNoLimit As Boolean = False) As Boolean
+    Public Function PAR_GetALLSelectionNamesByName(ByVal pName As String, ByRef Items As SelectionItem(), Optional ByVal DLLVersion As String = "", Optional ByVal IsNoLimit As Boolean = False) As Boolean Implements IL5A_Host.PAR_GetALLSelectionNamesByName
         Dim pno As Integer = 0
         Dim pSign As String = Space(128)
         Dim pName_strWork As String = Space(128)
@@ -135,7 +135,7 @@ Partial Public Class MDIParent
         Return False
     End Function
 
-    Public Function PAR_GetDispSelection(ByVal pno As Integer, ByVal Index As Integer, ByVal Low As Integer, ByRef dispselection As String, Optional ByVal DLLVersion As String = "") As Boolean
+    Public Function PAR_GetDispSelection(ByVal pno As Integer, ByVal Index As Integer, ByVal Low As Integer, ByRef dispselection As String, Optional ByVal DLLVersion As String = "") As Boolean Implements IL5A_Host.PAR_GetDispSelection
         Dim args As String = String.Empty
         Dim ret As Boolean
 
@@ -154,7 +154,7 @@ Partial Public Class MDIParent
         Return ret
     End Function
 
-    Public Function PAR_GetArea(ByVal pno As Integer, ByRef dataArea As TE_PARA_AREA, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean
+    Public Function PAR_GetArea(ByVal pno As Integer, ByRef dataArea As TE_PARA_AREA, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean Implements IL5A_Host.PAR_GetArea
         Dim tmp As Integer
         Dim err As Boolean = _base.PAR_GetArea(pno, tmp, DLLVersion, dllType)
         ' dataArea is assigned even when the call returns False. It then holds whatever tmp was
@@ -163,21 +163,21 @@ Partial Public Class MDIParent
         Return err
     End Function
 
-    Public Function PAR_GetDp(ByVal pno As Integer, ByRef dpType As TE_PARA_DP, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean
+    Public Function PAR_GetDp(ByVal pno As Integer, ByRef dpType As TE_PARA_DP, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean Implements IL5A_Host.PAR_GetDp
         Return _base.PAR_GetDp(pno, dpType, DLLVersion, dllType)
     End Function
-    Public Function PAR_GetDPReal(ByVal pno As Integer, ByRef pDP As Integer, Optional ByVal DLLVersion As String = "") As Boolean
+    Public Function PAR_GetDPReal(ByVal pno As Integer, ByRef pDP As Integer, Optional ByVal DLLVersion As String = "") As Boolean Implements IL5A_Host.PAR_GetDPReal
         Return _base.PAR_GetDPReal(pno, pDP, DLLVersion)
     End Function
 
-    Public Function PAR_GetDpRealWithSource(ByVal dpType As TE_PARA_DP, ByVal src() As Integer, ByRef dp As Integer, Optional ByVal DLLVersion As String = "") As Boolean
+    Public Function PAR_GetDpRealWithSource(ByVal dpType As TE_PARA_DP, ByVal src() As Integer, ByRef dp As Integer, Optional ByVal DLLVersion As String = "") As Boolean Implements IL5A_Host.PAR_GetDpRealWithSource
         Return _base.PAR_GetDpRealWithSource(dpType, src, dp, DLLVersion)
     End Function
-    Public Function PAR_GetDpSourceInfo(ByVal dpIndex As Integer, ByRef pno As Integer, ByRef DRegNo As Integer, ByRef dpType As TE_PARA_DP, ByRef src() As Integer, Optional ByVal DLLVersion As String = "") As Boolean
+    Public Function PAR_GetDpSourceInfo(ByVal dpIndex As Integer, ByRef pno As Integer, ByRef DRegNo As Integer, ByRef dpType As TE_PARA_DP, ByRef src() As Integer, Optional ByVal DLLVersion As String = "") As Boolean Implements IL5A_Host.PAR_GetDpSourceInfo
         Return _base.PAR_GetDpSourceInfo(dpIndex, pno, DRegNo, dpType, src, DLLVersion)
     End Function
 
-    Public Function PAR_GetIRelayNo(ByVal pno As Integer, ByRef IRelayNo As Integer, Optional ByVal DLLVersion As String = "") As Boolean
+    Public Function PAR_GetIRelayNo(ByVal pno As Integer, ByRef IRelayNo As Integer, Optional ByVal DLLVersion As String = "") As Boolean Implements IL5A_Host.PAR_GetIRelayNo
         Return _base.PAR_GetIRelayNo(pno, IRelayNo, DLLVersion)
     End Function
 
@@ -185,15 +185,15 @@ Partial Public Class MDIParent
         Return _base.PTN_GetMenuInfoByIndex(sheetNo, menuIndex, menuName, paramNum, groupNum, paramNo, dispAtr, DLLVersion)
     End Function
 
-    Public Function PAR_GetMenuInfoByIndex(ByVal sheetNo As Integer, ByVal menuIndex As Integer, ByRef menuName As String, ByRef paramNum As Integer, ByRef groupNum As Integer, ByRef paramNo As Integer, ByRef dispAtr As Integer, Optional ByVal DLLVersion As String = "") As Boolean
+    Public Function PAR_GetMenuInfoByIndex(ByVal sheetNo As Integer, ByVal menuIndex As Integer, ByRef menuName As String, ByRef paramNum As Integer, ByRef groupNum As Integer, ByRef paramNo As Integer, ByRef dispAtr As Integer, Optional ByVal DLLVersion As String = "") As Boolean Implements IL5A_Host.PAR_GetMenuInfoByIndex
         Return _base.PAR_GetMenuInfoByIndex(sheetNo, menuIndex, menuName, paramNum, groupNum, paramNo, dispAtr, DLLVersion)
     End Function
 
-    Public Function PAR_GetMenuInfoByName(ByVal menuName As String, ByRef sheetNo As Integer, ByRef menuIndex As Integer, ByRef paramNum As Integer, ByRef groupNum As Integer, ByRef paramNo As Integer, ByRef dispAtr As Integer, Optional ByVal DLLVersion As String = "") As Boolean
+    Public Function PAR_GetMenuInfoByName(ByVal menuName As String, ByRef sheetNo As Integer, ByRef menuIndex As Integer, ByRef paramNum As Integer, ByRef groupNum As Integer, ByRef paramNo As Integer, ByRef dispAtr As Integer, Optional ByVal DLLVersion As String = "") As Boolean Implements IL5A_Host.PAR_GetMenuInfoByName
         Return _base.PAR_GetMenuInfoByName(menuName, sheetNo, menuIndex, paramNum, groupNum, paramNo, dispAtr, DLLVersion)
     End Function
 
-    Public Function PAR_GetParaInfoByScreen(ByVal sheetNo As Integer, ByVal menuIndex As Integer, ByVal groupNum As Integer, ByVal displayLevel As Integer, ByVal screenParaIndex As Integer, ByRef paramIndex As Integer, ByRef paramName As String, ByRef Attribute As Integer, Optional ByVal DLLVersion As String = "", Optional ByVal cancel_skipcheck As Boolean = False) As Boolean
+    Public Function PAR_GetParaInfoByScreen(ByVal sheetNo As Integer, ByVal menuIndex As Integer, ByVal groupNum As Integer, ByVal displayLevel As Integer, ByVal screenParaIndex As Integer, ByRef paramIndex As Integer, ByRef paramName As String, ByRef Attribute As Integer, Optional ByVal DLLVersion As String = "", Optional ByVal cancel_skipcheck As Boolean = False) As Boolean Implements IL5A_Host.PAR_GetParaInfoByScreen
 
         Dim cancelskipcheck As Integer = 0  'default 0:check
 
@@ -206,7 +206,7 @@ Partial Public Class MDIParent
     End Function
 
     Public Function PAR_GetParameter(ByVal pno As Integer, ByRef pData As String, _
-                            Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean
+                            Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean Implements IL5A_Host.PAR_GetParameter
         'UTAから数値を取得
         If _base.PAR_GetParameter(pno, pData, DLLVersion, dllType) = False Then
             Return False
@@ -222,7 +222,7 @@ Partial Public Class MDIParent
     ''' This overload resolves the number from the key name first and fails if the name is unknown.
     ''' </summary>
     Public Function PAR_GetParameter(ByVal pKeyName As String, ByRef pData As String, _
-                            Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean
+                            Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean Implements IL5A_Host.PAR_GetParameter
         Dim pno As Integer = 0
         If PAR_GetParameterNoByName(pKeyName, pno, DLLVersion, dllType) = False Then
             Return False
@@ -241,7 +241,7 @@ Partial Public Class MDIParent
                 ByRef Flg_UpDate As Integer, ByRef Flg_Para As Integer, _
                 ByRef Flg_LadLD As Integer, ByRef Flg_LadST As Integer, _
                 ByRef Flg_dbf As Integer, ByRef Flg_Mnt As Integer, ByRef Flg_Profile As Integer, ByRef CanWriteDreg As Integer, ByRef pAttr As Integer, _
-                Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean
+                Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean Implements IL5A_Host.PAR_GetParameterDetails
         If _base.PAR_GetParameterDetails(pno, pSign, pName, pData, pUnit, pKeyName, pDCUName, _
                                         pUpper, pLower, Flg_UpDate, Flg_Para, Flg_LadLD, Flg_LadST, _
                                         Flg_dbf, Flg_Mnt, Flg_Profile, CanWriteDreg, pAttr, DLLVersion, dllType) = False Then
@@ -253,22 +253,22 @@ Partial Public Class MDIParent
     End Function
 
     Function PAR_GetParameterNoByName(ByVal pName As String, ByRef pno As Integer, _
-                            Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean
+                            Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean Implements IL5A_Host.PAR_GetParameterNoByName
         Return _base.PAR_GetParameterNoByName(pName, pno, DLLVersion, dllType)
     End Function
 
     Public Function PAR_GetResorceInfo(ByVal ResorceType As Integer, ByVal resIndex As Integer, ByRef ResorceValue As String, _
-                                            Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean
+                                            Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean Implements IL5A_Host.PAR_GetResorceInfo
         Return _base.PAR_GetResorceInfo(ResorceType, resIndex, ResorceValue, DLLVersion, dllType)
 
     End Function
 
     Public Function PAR_GetSelectionFiducial(ByVal pno As Integer, ByRef selectionfiducial As Integer, _
-                       Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean
+                       Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean Implements IL5A_Host.PAR_GetSelectionFiducial
         Return _base.PAR_GetSelectionFiducial(pno, selectionfiducial, DLLVersion, dllType)
     End Function
 
-    Public Function PAR_GetSelectionName(ByVal pno As Integer, ByVal sno As Integer, ByRef Item As String, ByRef dispselection As String, Optional ByVal DLLVersion As String = "", Optional ByVal IsNoLimit As Boolean = False) As Boolean
+    Public Function PAR_GetSelectionName(ByVal pno As Integer, ByVal sno As Integer, ByRef Item As String, ByRef dispselection As String, Optional ByVal DLLVersion As String = "", Optional ByVal IsNoLimit As Boolean = False) As Boolean Implements IL5A_Host.PAR_GetSelectionName
         Dim ret As Boolean = False
 
         If IsNoLimit = False Then
@@ -283,33 +283,33 @@ Partial Public Class MDIParent
     End Function
 
     Public Function PAR_GetSize(ByVal pno As Integer, ByRef paraSize As Integer, _
-                Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean
+                Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean Implements IL5A_Host.PAR_GetSize
         Return _base.PAR_GetSize(pno, paraSize, DLLVersion, dllType)
     End Function
 
     Public Function PAR_GetType(ByVal pno As Integer, ByRef paraType As Integer, _
-                Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean
+                Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None) As Boolean Implements IL5A_Host.PAR_GetType
         Return _base.PAR_GetType(pno, paraType, DLLVersion, dllType)
     End Function
 
     Public Function PAR_IsNotLimitPara(ByVal pno As Integer, ByVal pData As String, _
-                Optional ByVal DLLVersion As String = "") As Boolean
+                Optional ByVal DLLVersion As String = "") As Boolean Implements IL5A_Host.PAR_IsNotLimitPara
         ' Every path that hands entered data to the library (limit checks and writes) converts it
         ' with ExGlobalNumberToPeriodNumber first; the read paths do not.
         Dim tempData As String = ExGlobalNumberToPeriodNumber(pData)
         Return _base.PAR_IsNotLimitPara(pno, tempData, DLLVersion)
     End Function
 
-    Public Function PAR_IsNotSkipPara(ByVal pno As Integer, ByVal Attribute As Integer, ByVal displayLevel As Integer, Optional ByVal DLLVersion As String = "") As Boolean
+    Public Function PAR_IsNotSkipPara(ByVal pno As Integer, ByVal Attribute As Integer, ByVal displayLevel As Integer, Optional ByVal DLLVersion As String = "") As Boolean Implements IL5A_Host.PAR_IsNotSkipPara
         Return _base.PAR_IsNotSkipPara(pno, Attribute, displayLevel, DLLVersion)
     End Function
 
-    Public Function PAR_SetInitializeDLL(Optional ByVal DLLVersion As String = "") As Boolean
+    Public Function PAR_SetInitializeDLL(Optional ByVal DLLVersion As String = "") As Boolean Implements IL5A_Host.PAR_SetInitializeDLL
         Return _base.PAR_SetInitializeDLL(DLLVersion)
     End Function
 
     Public Function PAR_SetParameter(ByVal pno As Integer, ByVal pData As String, _
-                Optional ByVal DLLVersion As String = "") As Boolean
+                Optional ByVal DLLVersion As String = "") As Boolean Implements IL5A_Host.PAR_SetParameter
         Dim tempData As String = ExGlobalNumberToPeriodNumber(pData)
         Return _base.PAR_SetParameter(pno, tempData, DLLVersion)
     End Function
@@ -320,7 +320,7 @@ Partial Public Class MDIParent
                     ByRef Flg_UpDate As Integer, ByRef Flg_Para As Integer, _
                     ByRef Flg_LadLD As Integer, ByRef Flg_LadST As Integer, _
                     ByRef Flg_dbf As Integer, ByRef Flg_Mnt As Integer, ByRef Flg_Profile As Integer, ByRef CanWriteDreg As Integer, ByRef pAttr As Integer, _
-                    Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean
+                    Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean Implements IL5A_Host.PTN_GetParameterDetails
 
         If _base.PTN_GetParameterDetails(pno, pSign, pName, pData, pUnit, pKeyName, pDCUName, _
                                         pUpper, pLower, Flg_UpDate, Flg_Para, Flg_LadLD, Flg_LadST, _
@@ -332,22 +332,22 @@ Partial Public Class MDIParent
     End Function
 
     Public Function PTN_GetDPReal(ByVal pno As Integer, ByRef pDP As Integer, _
-                        Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean
+                        Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean Implements IL5A_Host.PTN_GetDPReal
 
         Return _base.PTN_GetDPReal(pno, pDP, DLLVersion, dllType, a_ptnno, a_segno)
     End Function
 
-    Public Function PTN_SetParameter(ByVal pno As Integer, ByVal pData As String, Optional ByVal DLLVersion As String = "", Optional ByVal a_inc As Integer = 0, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean
+    Public Function PTN_SetParameter(ByVal pno As Integer, ByVal pData As String, Optional ByVal DLLVersion As String = "", Optional ByVal a_inc As Integer = 0, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean Implements IL5A_Host.PTN_SetParameter
         Dim tempData As String = ExGlobalNumberToPeriodNumber(pData)
         Return _base.PTN_SetParameter(pno, tempData, DLLVersion, a_inc, a_ptnno, a_segno)
     End Function
 
-    Public Function PTN_GetUnitReal(ByVal pno As Integer, ByRef pUnit As String, Optional ByVal DLLVersion As String = "", Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean
+    Public Function PTN_GetUnitReal(ByVal pno As Integer, ByRef pUnit As String, Optional ByVal DLLVersion As String = "", Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean Implements IL5A_Host.PTN_GetUnitReal
         Return _base.PTN_GetUnitReal(pno, pUnit, DLLVersion, 1, 1)
     End Function
 
     Public Function PTN_GetParameter(ByVal pno As Integer, ByRef pData As String, _
-                        Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean
+                        Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean Implements IL5A_Host.PTN_GetParameter
         'UTAから数値を取得
         If _base.PTN_GetParameter(pno, pData, DLLVersion, dllType, a_ptnno, a_segno) = False Then
             Return False
@@ -362,7 +362,7 @@ Partial Public Class MDIParent
     ''' pattern and segment numbers. The register list is fetched on every call with dllType and is
     ''' not stored in _nept.
     ''' </summary>
-    Public Function PTN_GetALLSelectionNamesByName(ByVal pName As String, ByRef Items As SelectionItem(), Optional ByVal DLLVersion As String = "", Optional ByVal IsNoLimit As Boolean = False, Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean
+    Public Function PTN_GetALLSelectionNamesByName(ByVal pName As String, ByRef Items As SelectionItem(), Optional ByVal DLLVersion As String = "", Optional ByVal IsNoLimit As Boolean = False, Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean Implements IL5A_Host.PTN_GetALLSelectionNamesByName
         Dim pno As Integer = 0
         Dim pSign As String = Space(128)
         Dim pName_strWork As String = Space(128)
@@ -467,7 +467,7 @@ Partial Public Class MDIParent
         Return False
     End Function
 
-    Public Function PTN_GetSelectionName(ByVal pno As Integer, ByVal sno As Integer, ByRef Item As String, ByRef dispselection As String, Optional ByVal DLLVersion As String = "", Optional ByVal IsNoLimit As Boolean = False, Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean
+    Public Function PTN_GetSelectionName(ByVal pno As Integer, ByVal sno As Integer, ByRef Item As String, ByRef dispselection As String, Optional ByVal DLLVersion As String = "", Optional ByVal IsNoLimit As Boolean = False, Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean Implements IL5A_Host.PTN_GetSelectionName
         Dim ret As Boolean = False
 
         If IsNoLimit = True Then
@@ -480,12 +480,12 @@ Partial Public Class MDIParent
 
     End Function
 
-    Public Function PTN_IsNotLimitPara(ByVal pno As Integer, ByVal pData As String, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean
+    Public Function PTN_IsNotLimitPara(ByVal pno As Integer, ByVal pData As String, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean Implements IL5A_Host.PTN_IsNotLimitPara
         Dim tempData As String = ExGlobalNumberToPeriodNumber(pData)
         Return _base.PTN_IsNotLimitPara(pno, tempData, DLLVersion, dllType, a_ptnno, a_segno)
     End Function
 
-    Public Function PTN_GetLimitValue(ByVal pno As Integer, ByRef pUpper As Double, ByRef pLower As Double, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean
+    Public Function PTN_GetLimitValue(ByVal pno As Integer, ByRef pUpper As Double, ByRef pLower As Double, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As DLLType = DLLType.None, Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean Implements IL5A_Host.PTN_GetLimitValue
         Return _base.PTN_GetLimitValue(pno, pUpper, pLower, DLLVersion, dllType, a_ptnno, a_segno)
     End Function
 
@@ -498,7 +498,7 @@ Partial Public Class MDIParent
     ''' </summary>
     Public Sub ProcessingDivision(ByVal specialValue As Integer, ByRef dispValue As String, _
                                             ByRef writeData As String, ByVal DLLVersion As String, _
-                                            Optional ByRef errorFlg As Boolean = False, Optional ByRef hexFlg As Boolean = False)
+                                            Optional ByRef errorFlg As Boolean = False, Optional ByRef hexFlg As Boolean = False) Implements IL5A_Host.ProcessingDivision
         '表示用データの変換
         If dispValue.IndexOf(",") > 0 Then
             writeData = Trim(dispValue).Replace(",", ".")
@@ -699,7 +699,7 @@ Partial Public Class MDIParent
     ''' are not checked.
     ''' </summary>
     Public Sub Set_TS_PARAMETER_TABLEs(ByRef _Parameter As TS_PARAMETER_TABLE(), _
-                ByVal DLLVersion As String, ByVal IsNoLimit As Boolean)
+                ByVal DLLVersion As String, ByVal IsNoLimit As Boolean) Implements IL5A_Host.Set_TS_PARAMETER_TABLEs
         'パラメータ情報取得時に毎回設定するもの
 
         Dim ret As Boolean

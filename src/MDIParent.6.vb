@@ -116,7 +116,7 @@ Partial Public Class MDIParent
     ''' <remarks>
     ''' IL5A_Host.GetAllParaInfoByScreen() の実現。
     ''' </remarks>
-    Public Function GetAllParaInfoByScreenByPTN(ByVal menuName As String, ByVal DisplayLevel As IL5A_Host.LEVL_PARAMETER, Optional ByVal DLLVersion As String = "", Optional cancel_skipcheck As Boolean = False) As jp.co.welbetor.[is].UTAConv.IL5A_PAR.ParameterInfomation() Implements jp.co.welbetor.[is].UTAConv.IL5A_Host.GetAllParaInfoByScreen
+    Public Function GetAllParaInfoByScreenByPTN(ByVal menuName As String, ByVal DisplayLevel As IL5A_Host.LEVL_PARAMETER, Optional ByVal DLLVersion As String = "", Optional cancel_skipcheck As Boolean = False) As jp.co.welbetor.[is].UTAConv.IL5A_PAR.ParameterInfomation() Implements jp.co.welbetor.[is].UTAConv.IL5A_Host.GetAllParaInfoByScreenByPTN
         Dim j As Integer
         Dim lKmenu As Integer
 
@@ -177,6 +177,145 @@ Partial Public Class MDIParent
 
         Return param
     End Function
+
+    ''' <remarks>
+    ''' IL5A_Host.GetAllMenuInfoByPTN() の実現。
+    ''' </remarks>
+    Public Function GetAllMenuInfoByPTN(ByVal sheetNo As Integer, Optional ByVal DLLVersion As String = "") As IL5A_PAR.MenuParameter() Implements IL5A_Host.GetAllMenuInfoByPTN
+        Dim menuList As New List(Of IL5A_PAR.MenuParameter)
+        Dim menuName As String = String.Empty
+        Dim paramNum As Integer
+        Dim groupNum As Integer
+        Dim paramNo As Integer
+        Dim dispAtr As Integer
+
+        ' Menus are numbered from 0 and enumerated until the library rejects the index.
+        While PTN_GetMenuInfoByIndex(sheetNo, menuList.Count, menuName, paramNum, groupNum, paramNo, dispAtr, DLLVersion)
+            menuList.Add(New IL5A_PAR.MenuParameter With {.MenuIndex = menuList.Count, .MenuName = menuName, .ParaNum = paramNum, _
+                                                          .GroupNum = groupNum, .paramNo = paramNo, .MenuAttrib = dispAtr})
+        End While
+        Return menuList.ToArray()
+    End Function
+
+#End Region
+
+#Region " PAR IL5A_HostI/F"
+
+    ''' <remarks>
+    ''' IL5A_Host.GetAllMenuInfo() の実現。
+    ''' </remarks>
+    Public Function GetAllMenuInfo(ByVal sheetNo As Integer, Optional ByVal DLLVersion As String = "") As IL5A_PAR.MenuParameter() Implements IL5A_Host.GetAllMenuInfo
+        Dim menuList As New List(Of IL5A_PAR.MenuParameter)
+        Dim menuName As String = String.Empty
+        Dim paramNum As Integer
+        Dim groupNum As Integer
+        Dim paramNo As Integer
+        Dim dispAtr As Integer
+
+        ' Menus are numbered from 0 and enumerated until the library rejects the index.
+        While PAR_GetMenuInfoByIndex(sheetNo, menuList.Count, menuName, paramNum, groupNum, paramNo, dispAtr, DLLVersion)
+            menuList.Add(New IL5A_PAR.MenuParameter With {.MenuIndex = menuList.Count, .MenuName = menuName, .ParaNum = paramNum, _
+                                                          .GroupNum = groupNum, .paramNo = paramNo, .MenuAttrib = dispAtr})
+        End While
+        Return menuList.ToArray()
+    End Function
+
+    ''' <remarks>
+    ''' IL5A_Host.GetAllParaInfoByScreen() の実現。
+    ''' </remarks>
+    Public Function GetAllParaInfoByScreen(ByVal menuName As String, ByVal DisplayLevel As IL5A_Host.LEVL_PARAMETER, Optional ByVal DLLVersion As String = "", Optional ByVal cancel_skipcheck As Boolean = False) As IL5A_PAR.ParameterInfomation() Implements IL5A_Host.GetAllParaInfoByScreen
+        Dim param As New List(Of IL5A_PAR.ParameterInfomation)
+        Dim iDispTitle As Integer
+        Dim lKmenu As Integer = -1
+        Dim iParanum As Integer
+        Dim iGroupnum As Integer = 1
+        Dim iMenunum As Integer
+        Dim iDispAtr As Integer
+        Dim lScode As Integer
+        Dim sShortName As String = ""
+        Dim lParaAttribte As Integer
+
+        PAR_GetMenuInfoByName(menuName, iDispTitle, lKmenu, iParanum, iGroupnum, iMenunum, iDispAtr, DLLVersion)
+
+        For j As Integer = 1 To iGroupnum
+            Dim lScreenParaIndex As Integer = 1   ' 画面内のパラメータINDEX(Screen内での画面表示順)
+            While (PAR_GetParaInfoByScreen(iDispTitle, lKmenu, j, CType(DisplayLevel, Integer), lScreenParaIndex, _
+                                    lScode, sShortName, lParaAttribte, DLLVersion, cancel_skipcheck))
+                lScreenParaIndex += 1
+                If Not IsDisplayToolParameter(lParaAttribte) Then
+                    Continue While
+                End If
+                param.Add(New IL5A_PAR.ParameterInfomation With {.paraKeyName = sShortName, .ParaAttr = lParaAttribte, .paramNo = lScode})
+            End While
+        Next j
+
+        If param.Count = 0 Then
+            Return Nothing
+        End If
+        Return param.ToArray()
+    End Function
+
+    ''' <remarks>
+    ''' IL5A_Host.GetParaDataDLL() の実現。全メニューのパラメータを読み込む。
+    ''' </remarks>
+    Public Function GetParaDataDLL(Optional ByVal DLLVersion As String = "", Optional ByVal cancel_skipcheck As Boolean = False, Optional ByVal isIntoLadderDp As Boolean = True) As IL5A_PAR.L5A_DataParameter Implements IL5A_Host.GetParaDataDLL
+        Dim ret As New IL5A_PAR.L5A_DataParameter
+        Dim paraList As New List(Of IL5A_PAR.ParameterInfomation)
+        Dim tmpUPPER As Double
+        Dim tmpLOWER As Double
+
+        For Each menu As IL5A_PAR.MenuParameter In GetAllMenuInfo(1, DLLVersion)
+            Dim param As IL5A_PAR.ParameterInfomation() = GetAllParaInfoByScreen(menu.MenuName, IL5A_Host.LEVL_PARAMETER.Professional, DLLVersion, cancel_skipcheck)
+            If param Is Nothing Then
+                Continue For
+            End If
+            For Each para As IL5A_PAR.ParameterInfomation In param
+                With para
+                    PAR_GetParameterNoByName(.paraKeyName, .paramNo, DLLVersion)
+                    PAR_GetType(.paramNo, .ParaType, DLLVersion)
+                    PAR_GetParameterDetails(.paramNo, .ParaMark, .ParaDispName, .ParaData, .ParaUnit, "", .ParaDCUName, _
+                                            tmpUPPER, tmpLOWER, 0, 0, 0, 0, 0, 0, 0, 0, .ParaAttr, DLLVersion)
+                    .ParaUpper = tmpUPPER
+                    .ParaLower = tmpLOWER
+                    ' Type 8 data keeps its spaces; every other type is trimmed.
+                    If .ParaType <> 8 Then
+                        .ParaData = Trim(.ParaData)
+                    End If
+                    PAR_GetDPReal(.paramNo, .ParaDecimalPoint, DLLVersion)
+                    PAR_GetSize(.paramNo, .ParaMaxByteLength, DLLVersion)
+                    If .ParaType = 0 Or .ParaType = 9 Then
+                        If PAR_GetALLSelectionNamesByName(.paraKeyName, .ParaSelectItems, DLLVersion) AndAlso .ParaSelectItems IsNot Nothing Then
+                            .ParaSelectNum = .ParaSelectItems.Length
+                        End If
+                    End If
+                    .IsCommunicationSettingParameter = False
+                    .IsSkip = False
+                End With
+                paraList.Add(para)
+            Next
+        Next
+
+        ret.paramInfo = paraList.ToArray()
+        Return ret
+    End Function
+
+#End Region
+
+#Region " IXmlSerializable"
+
+    Public Function GetSchema() As System.Xml.Schema.XmlSchema Implements System.Xml.Serialization.IXmlSerializable.GetSchema
+        Return Nothing
+    End Function
+
+    Public Sub ReadXml(ByVal reader As System.Xml.XmlReader) Implements System.Xml.Serialization.IXmlSerializable.ReadXml
+    End Sub
+
+    Public Sub WriteXml(ByVal writer As System.Xml.XmlWriter) Implements System.Xml.Serialization.IXmlSerializable.WriteXml
+    End Sub
+
+#End Region
+
+#Region " PTN IL5A_HostI/F"
 
     ''' <remarks>
     ''' IL5A_Host.PTN_GetMenuInfoByName() の実現。
@@ -304,7 +443,7 @@ Partial Public Class MDIParent
     ''' <remarks>
     ''' IL5A_Host.GetParaDataByStep() の実現。
     ''' </remarks>
-    Public Function GetParaDataDLLByStep(ByVal WithBaseParameter As Boolean, ByVal DLLVersion As String, ByVal cancel_skipcheck As Boolean, ByVal PatternNum As List(Of Integer)) As IL5A_STP.L5A_DataStep
+    Public Function GetParaDataDLLByStep(ByVal WithBaseParameter As Boolean, ByVal DLLVersion As String, ByVal cancel_skipcheck As Boolean, ByVal PatternNum As List(Of Integer)) As IL5A_STP.L5A_DataStep Implements IL5A_Host.GetParaDataDLLByStep
         Dim L5ADtStep As New IL5A_STP.L5A_DataStep
         Dim lCnt As Integer = 0
         Dim MenuTitle As String = String.Empty
@@ -382,7 +521,7 @@ Partial Public Class MDIParent
     ''' <param name="DLLVersion"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetParaDataDLLBySteoOne(ByVal ptnNo As Integer, ByVal menuData As IL5A_PAR.MenuParameter(), ByVal DLLVersion As String, ByVal SkipCheck As Boolean) As IL5A_STP.PatternData
+    Public Function GetParaDataDLLBySteoOne(ByVal ptnNo As Integer, ByVal menuData As IL5A_PAR.MenuParameter(), ByVal DLLVersion As String, ByVal SkipCheck As Boolean) As IL5A_STP.PatternData Implements IL5A_Host.GetParaDataDLLBySteoOne
         Dim ParaData As New IL5A_STP.PatternData
         Dim baseObj As New STP_Base()
         baseObj.Host = Me

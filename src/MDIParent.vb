@@ -1,6 +1,6 @@
 Imports System.IO
 Imports jp.co.welbetor.[is].UTAConv.ConvertMethod
-Imports jp.co.welbetor.[is].UTAConv.IL5A_Host
+Imports DLLType = jp.co.welbetor.[is].UTAConv.IL5A_Host.DLLType
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class MDIParent

@@ -13,6 +13,16 @@ Public Class PYS_Check
     Private _pmdParameter As CheckParameter
 
     ''' <summary>
+    ''' RCMD group numbers; the value is the n of the PYS keys.
+    ''' </summary>
+    Public Enum RCMD_Type
+        RCMD1 = 1
+        RCMD2 = 2
+        RCMD3 = 3
+        RCMD4 = 4
+    End Enum
+
+    ''' <summary>
     ''' Builds 24 keys: SEL, PMD, and A and B for m = 1 to 11. Replace is case-sensitive, so only
     ''' the lowercase n and m change; for Group 2 and m 3, PNO_Am_PYSn becomes PNO_A3_PYS2.
     ''' </summary>
@@ -44,7 +54,7 @@ Public Class PYS_Check
     ''' Default property with a side effect: a True result also selects the PMD entry that the PMD_*
     ''' getters read. Those getters raise NullReferenceException until this has returned True once.
     ''' </summary>
-    Default Public ReadOnly Property CanWritePMD_PYS(ByVal KeyName As String) As Boolean
+    Default Public ReadOnly Property Item(ByVal KeyName As String) As Boolean
         Get
             Dim rtn As Boolean = KeyName.Equals(_pys_sel_keyname)
             If rtn Then
@@ -84,6 +94,17 @@ Public Class PYS_Check
             Return _pmdParameter.IsSkip
         End Get
     End Property
+    ''' <summary>
+    ''' True for the parameter entry of this group's PMD key.
+    ''' </summary>
+    Public Function IsMatch(ByVal p As IL5A_PAR.ParameterInfomation) As Boolean
+        Return p IsNot Nothing AndAlso _pmd_pys_keyname.Equals(p.paraKeyName)
+    End Function
+
+    Public Function IsMatch_PYS(ByVal p As IL5A_PAR.ParameterInfomation) As Boolean
+        Return IsMatch(p)
+    End Function
+
     Public ReadOnly Property IsPMD_PYS(ByVal KeyName As String) As Boolean
         Get
             Return KeyName.Equals(_pmd_pys_keyname)

@@ -57,12 +57,12 @@ Public Class ZipFile
             baseStream = New FileStream(zipName, mode)
             thisWriter = New ZipWriter(baseStream)
             thisWriter.WriteSuperHeader(0, 6)
-            ' The reader gets the text from the last backslash to the last dot, backslash
-            ' included: "C:\data\conf.zip" gives "\conf". The last dot must follow a
-            ' backslash, or Substring throws ArgumentOutOfRangeException, which this
+            ' The reader gets the text from the last backslash or slash to the last dot,
+            ' separator included: "C:\data\conf.zip" gives "\conf". The last dot must follow a
+            ' separator, or Substring throws ArgumentOutOfRangeException, which this
             ' constructor does not catch.
             Dim stPoint As Integer = zipName.LastIndexOf(".")
-            Dim endPos As Integer = zipName.LastIndexOf("\")
+            Dim endPos As Integer = zipName.LastIndexOfAny(New Char() {"\"c, "/"c})
             thisReader = New ZipReader(baseStream, zipName.Substring(endPos, stPoint - endPos))
             zipEntries = thisReader.GetAllEntries()
         Catch ex As IOException
@@ -84,9 +84,9 @@ Public Class ZipFile
             baseStream = New FileStream(zipName, FileMode.Open)
             thisWriter = New ZipWriter(baseStream)
             ' This uses the same name derivation as the other constructor, but here a name
-            ' without a backslash is caught, and zipEntries stays Nothing.
+            ' without a separator is caught, and zipEntries stays Nothing.
             Dim stPoint As Integer = zipName.LastIndexOf(".")
-            Dim endPos As Integer = zipName.LastIndexOf("\")
+            Dim endPos As Integer = zipName.LastIndexOfAny(New Char() {"\"c, "/"c})
             thisReader = New ZipReader(baseStream, zipName.Substring(endPos, stPoint - endPos))
             zipEntries = thisReader.GetAllEntries()
         Catch ex As IOException
