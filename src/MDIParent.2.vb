@@ -448,7 +448,7 @@ Partial Public Class MDIParent
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub MenuStrip_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub MenuStrip_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MenuStrip.MouseDown
 
         ' Right-click is accepted only while the enable time still lies in the future. Resetting
         ' it to Now closes the window, so each key press allows one attempt.

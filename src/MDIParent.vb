@@ -245,7 +245,11 @@ Partial Public Class MDIParent
         Close()
     End Sub
 
-    Private Sub MDIParent_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub AboutToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click
+        NeptuneMsgBox(My.Application.Info.ProductName & " R" & GetVersion3(My.Application.Info.Version), MsgBoxStyle.Information)
+    End Sub
+
+    Private Sub MDIParent_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
         ' KeyPreview is set in InitializeComponent, so this form sees key presses before its child
         ' windows do. The stored time is 300 ms after the Alt+Ctrl+Shift press.
@@ -259,12 +263,12 @@ Partial Public Class MDIParent
 
     ''' <summary>
     ''' Relative paths used after the next line resolve against the Windows system folder, not the
-    ''' program folder.
+    ''' program folder. Where there is no system folder (Mono on Linux) the current folder stays.
     ''' </summary>
-    Private Sub MDIParent_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MDIParent_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' 起動時にシステムルートディレクトリを読込む
         ' 良くないが、無くなることはないはず
-        Directory.SetCurrentDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.System))
+        If System.Environment.GetFolderPath(Environment.SpecialFolder.System) <> "" Then Directory.SetCurrentDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.System))
 
         _l5aProperty = New UTAConvProperty()
         _l5aProperty.Load()
@@ -282,6 +286,7 @@ Partial Public Class MDIParent
         If IsNothing(UTAConvTable) Then
             Common.NeptuneMsgBox(My.Resources.MSG_E_ERR_INCETANCE, MsgBoxStyle.Critical)
             Close()
+            Exit Sub
         End If
 
         UTAConvTable_UT3X = ConvertMethod.GetUTAConvTable_UT3()
@@ -292,6 +297,7 @@ Partial Public Class MDIParent
         If IsNothing(UTAConvTable_PTN) Then
             Common.NeptuneMsgBox(My.Resources.MSG_E_ERR_INCETANCE, MsgBoxStyle.Critical)
             Close()
+            Exit Sub
         End If
 
         InitializeProgressBar(0)

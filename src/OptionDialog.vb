@@ -115,7 +115,7 @@ Public Class OptionDialog
 
     End Sub
 
-    Private Sub TextBox_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxErrPath.GotFocus, TextBoxGreenPath.GotFocus, TextBoxPath.GotFocus
+    Private Sub TextBox_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxErrPath.GotFocus, TextBoxGreenPath.GotFocus, TextBoxPath.GotFocus, TextBoxPTNPath.GotFocus
 
         Dim textBoxFolderPath As TextBox = CType(sender, TextBox)
         ' The whole path is selected so typing replaces it rather than appending.
