@@ -234,7 +234,7 @@ Public Class ConvertCompile
             SpaceIndex = InStr(targetCmd.Substring(AtIndex), Space(1))
             If SpaceIndex > 0 Then
                 FirstCmd = Trim(Left(targetCmd, AtIndex + SpaceIndex - 1))
-                SecondCmd = Mid(targetCmd, SpaceIndex + 2)
+                SecondCmd = Mid(targetCmd, AtIndex + SpaceIndex + 1)
                 ' The split is accepted only when the rest is a known command. Otherwise the
                 ' caller keeps the whole line, and the outputs are ignored whenever False is
                 ' returned.

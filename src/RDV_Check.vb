@@ -283,14 +283,14 @@ Public Class RDV_Check
 
             If _rdv_list.Contains(KeyName) Then
                 If _rdv_isFirstPara Then
-                    If _rdv_Value.Equals(0) Then
+                    If _rdv_Value = "0" Then
                         rtn = RDVCheckResult.Not_Write
                     Else
                         rtn = RDVCheckResult.Can_Write_RDV
                     End If
                     _rdv_isFirstPara = False
                 Else
-                    If _rdv_Value.Equals(0) Then
+                    If _rdv_Value = "0" Then
                         rtn = RDVCheckResult.Not_Write
                     Else
                         rtn = RDVCheckResult.Can_Write

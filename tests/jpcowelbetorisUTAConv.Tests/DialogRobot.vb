@@ -52,7 +52,14 @@ Public NotInheritable Class DialogRobot
         Else
             ' Posted, so that a dialog the answer opens runs outside this tick.
             Dim answer As Action(Of Form) = _answers.Dequeue()
-            top.BeginInvoke(answer, top)
+            top.BeginInvoke(New Action(Sub()
+                                           Try
+                                               answer(top)
+                                           Catch ex As Exception
+                                               Unexpected.Add(ex.Message & " in " & DescribeForm(top))
+                                               top.DialogResult = DialogResult.Cancel
+                                           End Try
+                                       End Sub))
         End If
     End Sub
 
@@ -65,9 +72,9 @@ Public NotInheritable Class DialogRobot
         Return f.GetType().Name & " '" & If(MessageText(f), f.Text) & "'"
     End Function
 
-    ''' <summary>A string of the program's own resources.</summary>
+    ''' <summary>A string of the program's own resources, as a message box shows it.</summary>
     Public Shared Function Resource(ByVal key As String) As String
-        Return New Resources.ResourceManager("jp.co.welbetor.is.UTAConv.Resources", GetType(MDIParent).Assembly).GetString(key)
+        Return New Resources.ResourceManager("jp.co.welbetor.is.UTAConv.Resources", GetType(MDIParent).Assembly).GetString(key).Replace("@CRLF@", vbCrLf)
     End Function
 
     Public Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
@@ -76,7 +83,10 @@ Public NotInheritable Class DialogRobot
 
     ''' <summary>Closes a message box with the given answer.</summary>
     Public Shared Function Reply(ByVal result As DialogResult) As Action(Of Form)
-        Return Sub(f) f.DialogResult = result
+        Return Sub(f)
+                   If MessageText(f) Is Nothing Then Throw New InvalidOperationException("not a message box")
+                   f.DialogResult = result
+               End Sub
     End Function
 
     ''' <summary>Presses the named button of one of the program's forms.</summary>
@@ -95,7 +105,10 @@ Public NotInheritable Class DialogRobot
 
     ''' <summary>Confirms a folder browser, which opens at the folder the program chose.</summary>
     Public Shared Function ChooseFolder() As Action(Of Form)
-        Return Sub(f) AllControls(f).OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+        Return Sub(f)
+                   If MessageText(f) IsNot Nothing Then Throw New InvalidOperationException("not a folder browser")
+                   AllControls(f).OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+               End Sub
     End Function
 
     ''' <summary>Runs the program's message loop until every answer is used.</summary>
