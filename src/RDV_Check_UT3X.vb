@@ -193,7 +193,7 @@ Public Class RDV_Check_UT3X
                 '初めてのパラメータ書き込み時だけ
                 If _rdv_isFirstPara Then
                     '書かない '有効にしない
-                    If _rdv_Value.Equals(0) Then
+                    If _rdv_Value = "0" Then
                         ret = RDVCheckResult.Not_Write
                     Else
                         ret = RDVCheckResult.Can_Write_RDV    ' #11076
@@ -201,7 +201,7 @@ Public Class RDV_Check_UT3X
                     _rdv_isFirstPara = False
                 Else
                     '書かない '有効にしない
-                    If _rdv_Value.Equals(0) Then
+                    If _rdv_Value = "0" Then
                         ret = RDVCheckResult.Not_Write
                     Else
                         ret = RDVCheckResult.Can_Write

@@ -125,4 +125,61 @@ Public Class ConvertTests
         Assert.Equal("1234", SavedParameters(IO.Path.Combine(folder, "plain.uta"))("PNO_TMR1"))
         Assert.False(IO.File.Exists(IO.Path.Combine(folder, "plain.txt")))
     End Sub
+
+    ''' <summary>An enhanced parameter file; words are (index, value) pairs of lData.</summary>
+    Public Shared Function EnhancedFile(ByVal system As Integer, ByVal ParamArray words() As Integer) As Green.typeEnhanceParameterFile
+        Dim file As New Green.typeEnhanceParameterFile
+        file.uModelInfo.lSystem = If(system > &H7FFF, system - &H10000, system)   ' stored sign-extended
+        ReDim file.sTitleName(2)
+        ReDim file.sTitle(1)
+        ReDim file.lData(1299)
+        ReDim file.uUsr(7)
+        For i As Integer = 0 To words.Length - 1 Step 2
+            file.lData(words(i)) = words(i + 1)
+        Next
+        Return file
+    End Function
+
+    ''' <summary>Converts one file through the menu, answering every dialog, and returns the saved values.</summary>
+    Private Shared Function ConvertAndSave(ByVal source As String, ByVal target As String, ByVal errorRows As List(Of String()), ByVal noDefaultLadder As Boolean) As Dictionary(Of String, String)
+        Dim answers As New List(Of Action(Of Form)) From {DialogRobot.ChooseFile(source), DialogRobot.Reply(DialogResult.OK), ReadErrorList(errorRows)}
+        ' Where CTLMD is not 0, the missing default ladder program is reported before the save question.
+        If noDefaultLadder Then answers.Add(DialogRobot.Reply(DialogResult.OK))
+        answers.AddRange({DialogRobot.Reply(DialogResult.Yes), DialogRobot.ChooseFile(target)})
+        Using main As New MDIParent()
+            main.Show()
+            Using robot As New DialogRobot(answers.ToArray())
+                ClickLink(main, "LinkLabelFileSelect")
+                Assert.True(robot.Unexpected.Count = 0 AndAlso robot.Pending = 0, String.Join(" | ", robot.Unexpected.Concat(robot.Messages)))
+            End Using
+        End Using
+        Return SavedParameters(target)
+    End Function
+
+    <Fact>
+    Public Sub EnhancedUT350FileIsConverted()
+        Dim folder As String = NewFolder()
+        Dim source As String = WriteFile(IO.Path.Combine(folder, "ut3.t3d"), EnhancedFile(&H8003, 204, 1234, 205, 125, 206, 1, 207, 40000, 1100, 205))
+        Dim errorRows As New List(Of String())
+        Dim saved As Dictionary(Of String, String) = ConvertAndSave(source, IO.Path.Combine(folder, "ut3.utb"), errorRows, True)
+        Assert.Equal("1234", saved("PNO_TMR1"))
+        Assert.Equal("125", saved("PNO_FL_L1"))
+        Assert.Equal("1", saved("PNO_ACT_L1"))
+        Assert.Equal("103", saved("PNO_DO1_SEL"))
+        Assert.Equal({"1", "SP", "40000", "SP", "0", DialogRobot.Resource("CONV_ERRTYPE_LIMITOVER")}, Assert.Single(errorRows))
+    End Sub
+
+    <Fact>
+    Public Sub OldUP550FileIsConverted()
+        Dim folder As String = NewFolder()
+        Dim source As String = WriteFile(IO.Path.Combine(folder, "up5.5pd"), NormalFile("UP550-01", 204, 1234, 205, 125, 206, 1, 207, 40000, 1100, 205, 1105, 5001))
+        Dim errorRows As New List(Of String())
+        Dim saved As Dictionary(Of String, String) = ConvertAndSave(source, IO.Path.Combine(folder, "up5.upa"), errorRows, False)
+        Assert.Equal("1234", saved("PNO_TMR1"))
+        Assert.Equal("125", saved("PNO_FL_L1"))
+        Assert.Equal("1", saved("PNO_ACT_L1"))
+        Assert.Equal("103", saved("PNO_DO1_SEL"))
+        Assert.Equal("41", saved("PNO_DO1S_E0"))
+        Assert.Equal({"1", "SP", "40000", "SP", "0", DialogRobot.Resource("CONV_ERRTYPE_LIMITOVER")}, Assert.Single(errorRows))
+    End Sub
 End Class
