@@ -58,6 +58,7 @@ Partial Class GreenPatternNormal
             ret.lTime = oldSeg.lTime
             ret.lTMRT = oldSeg.lTMRT
             ret.lPIDno = oldSeg.lPIDno
+            ret.lJC = oldSeg.lJC
             ' Sized from the source, so a source whose uEvent is Nothing throws here.
             ReDim ret.uEvent(oldSeg.uEvent.Length - 1)
             Dim i As Integer

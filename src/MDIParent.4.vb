@@ -343,7 +343,7 @@ Partial Public Class MDIParent
     End Function
 
     Public Function PTN_GetUnitReal(ByVal pno As Integer, ByRef pUnit As String, Optional ByVal DLLVersion As String = "", Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean Implements IL5A_Host.PTN_GetUnitReal
-        Return _base.PTN_GetUnitReal(pno, pUnit, DLLVersion, 1, 1)
+        Return _base.PTN_GetUnitReal(pno, pUnit, DLLVersion, a_ptnno, a_segno)
     End Function
 
     Public Function PTN_GetParameter(ByVal pno As Integer, ByRef pData As String, _

@@ -157,7 +157,8 @@ Partial Public Class MDIParent
             While (PTN_GetParaInfoByScreen(iDispTitle, lKmenu, j, CType(DisplayLevel, Integer), lScreenParaIndex, _
                                     lScode, sShortName, lParaAttribte, DLLVersion, cancel_skipcheck))
                 If Not IsDisplayToolParameter(lParaAttribte) Then
-                    Continue For
+                    lScreenParaIndex += 1
+                    Continue While
                 End If
                 ReDim Preserve param(nCount)
                 param(nCount) = New IL5A_PAR.ParameterInfomation
