@@ -48,4 +48,40 @@ Public Class StartTests
         Assert.Equal(folder, saved.FolderInfo.ErrorFileFolder)
         Assert.Equal(folder, saved.FolderInfo.PetternFileFolder)
     End Sub
+
+    <Fact>
+    Public Sub DebugMenuOpensWithThePasswordAfterAltCtrlShiftAndARightClick()
+        Dim enter As Func(Of String, Action(Of Form)) = Function(password) Sub(f)
+                                                                              f.Controls.Find("TextBoxPassword", True)(0).Text = password
+                                                                              CType(f.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+                                                                          End Sub
+        Dim raise As Action(Of Control, String, EventArgs) = Sub(c, name, e) GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+        Using main As New MDIParent()
+            main.Show()
+            Using robot As New DialogRobot(enter("y"), DialogRobot.Reply(DialogResult.OK), enter("Y"))
+                raise(main.MainMenuStrip, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 10, 10, 0))
+                Assert.Equal(3, robot.Pending)
+                raise(main, "OnKeyDown", New KeyEventArgs(Keys.Right Or Keys.Alt Or Keys.Control Or Keys.Shift))
+                raise(main.MainMenuStrip, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 10, 10, 0))
+                Assert.Empty(robot.Unexpected)
+                Assert.Equal({DialogRobot.Resource("MSG_E_DIFF_PASSWORD")}, robot.Messages)
+                Assert.Equal(0, robot.Pending)
+            End Using
+            Assert.True(MenuItem(main, "DebugMenu").Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsNameAndVersionAndExitCloses()
+        Using main As New MDIParent()
+            main.Show()
+            Using robot As New DialogRobot(DialogRobot.Reply(DialogResult.OK))
+                MenuItem(main, "AboutToolStripMenuItem").PerformClick()
+                Dim product As String = GetType(MDIParent).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyProductAttribute), False).Cast(Of Reflection.AssemblyProductAttribute)().Single().Product
+                Assert.Equal({product & " R1.00.00"}, robot.Messages)
+            End Using
+            MenuItem(main, "ExitToolStripMenuItem").PerformClick()
+            Assert.True(main.IsDisposed)
+        End Using
+    End Sub
 End Class
