@@ -408,7 +408,7 @@ Public Class Base
         ' The attribute comes back as hex text, for example "0x1A", which becomes 26. Every "0x"
         ' is removed before parsing. An empty result leaves pAttr at 0. Text that is not valid hex
         ' makes Convert.ToInt32 throw FormatException, which is not caught here.
-        strPAttr = GetStringData(CType(arg(17), String))
+        strPAttr = GetStringData(CType(arg(17), String)).Trim()
         pAttr = 0
         If (Not String.IsNullOrEmpty(strPAttr)) Then
             Dim hex As String = strPAttr.Replace("0x", String.Empty)
