@@ -184,6 +184,8 @@ Partial Public Module ConvertMethod
                 If Not ret Then
                     Return False
                 End If
+            Else
+                Return False
             End If
 
             '---------------------------------------------------------------------
