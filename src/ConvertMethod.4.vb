@@ -71,8 +71,8 @@ Partial Public Module ConvertMethod
     End Function
 
     Private Function CheckModel_Enhance(ByVal Model As Integer) As Boolean
-        ' Any code above 70 counts, which covers every code in the _Enhance checks below.
-        If Model > 70 Then
+        ' Any code above 70 except the older UP550 codes counts, which covers every code in the _Enhance checks below.
+        If Model > 70 AndAlso Not CheckUP550(Model) Then
             Return True
         End If
         Return False
