@@ -124,7 +124,7 @@ Partial Public Module ConvertMethod
         Dim NewPnoValue As Integer = 0
 
         '' GetIRelay Table Data From Table File
-        ConvTable = GetUTAConvTableI()
+        ConvTable = If(GetUTAConvTableI(), New List(Of IConverterInfo))
 
         '' Changing CheckNum , ConvertNum Find
         For i = 0 To ConvTable.Count - 1
@@ -216,7 +216,7 @@ Partial Public Module ConvertMethod
     ''' <remarks></remarks>
     Private Function Change_DRegister(ByVal CheckNum As Integer, ByVal _OldData As MDIParent.OldData, ByRef convErrorList As System.Collections.Generic.List(Of ConvErrorInfo), ByVal UTAConvTable As List(Of ConverterInfo), ByRef SystemData As IL5A_Host.L5A_DataSystem) As String
 
-        If CheckNum >= 601 Or CheckNum <= 605 Then
+        If CheckNum >= 601 And CheckNum <= 605 Then
             '' Declered
             Dim DRegName() As String  '' Divisionary parameter
             Dim DRegValue As Integer    '' current DREGSTERvalue in parameter
@@ -460,7 +460,7 @@ Partial Public Module ConvertMethod
         Dim ConvInfo As DConverterInfo   '' refered table (one column)
 
         '' Initialize
-        ConvList = GetUTAConvTableD()
+        ConvList = If(GetUTAConvTableD(), New List(Of DConverterInfo))
 
         '' search DREG by for
         For Index = 0 To ConvList.Count - 1
