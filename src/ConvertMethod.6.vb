@@ -400,7 +400,7 @@ Partial Public Module ConvertMethod
                     If _AlarmSetting <> 21 And _AlarmSetting <> 22 Then
                         'DO-1の場合か_AlarmSetting値がMV/DO2-1との比較結果ともにDO入力ではない
                         'データをコピーする
-                        ret = _OldData.lData(_Offset + 924).ToString
+                        ret = _OldData.lData(CheckNum - 1441 + 924).ToString
                     End If
                 ' For 1401 to 1423 the returned value is the write-destination number taken from
                 ' the tables, not a copied setting.
