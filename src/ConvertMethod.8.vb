@@ -148,6 +148,9 @@ Partial Public Module ConvertMethod
     Private Function ReferDRegisterByDREG_UP5x(DREG As Integer) As DConverterInfo
         ' The table file is read again on every call, and the first matching row wins.
         Dim ConvertTable As List(Of DConverterInfo) = GetUTAConvTableD_UP5x()
+        If IsNothing(ConvertTable) Then
+            Return New DConverterInfo()
+        End If
         For ConvTable As Integer = 0 To ConvertTable.Count - 1
             If ConvertTable(ConvTable).DREG = DREG Then
                 Return ConvertTable(ConvTable)
@@ -298,6 +301,9 @@ Partial Public Module ConvertMethod
 
     Private Function ReferIRelay_UP5(settingData As Integer, ByRef convErrorList As List(Of ConvErrorInfo), SystemData As IL5A_Host.L5A_DataSystem, ParaInfo As IL5A_PAR.ParameterInfomation) As String
         Dim ConvertTable As List(Of IConverterInfo) = GetUTAConvTableI_UP5x()
+        If IsNothing(ConvertTable) Then
+            Return String.Empty
+        End If
         Dim ConvNum As Integer = -1
         Dim No As Integer = 0
         'UP550Ver3.30 _Indicator追加対応_Update_Start</comment_20171212_add>
