@@ -427,6 +427,8 @@ Partial Public Module ConvertMethod
         '[ 切り出したTIME / EVENTの設定 ]
         SetNeptSegEvent(ptnData, neptSegEventList)
 
+        Return True
+
     End Function
 
     Public Function CreateSegData(ByVal segCount As Integer) As IL5A_STP.DataSEG()
@@ -577,9 +579,9 @@ Partial Public Module ConvertMethod
         Dim ret As Double = 0
 
         ' Example: start 0, target 2000, lTMRT 10 gives 12000 and is capped to 5999. The new
-        ' rate is 2000 * 60 / 5999, rounded to 20. Unlike CalcSegTime this uses the signed
-        ' difference, so a falling segment gets a negative rate.
-        ret = (oldSegData.lTSP(0) - start) * 60 / segTime
+        ' rate is 2000 * 60 / 5999, rounded to 20. Like CalcSegTime this uses the absolute
+        ' difference, so a falling segment also gets a positive rate.
+        ret = Math.Abs(oldSegData.lTSP(0) - start) * 60 / segTime
 
         ret = Math.Floor(ret + 0.5)
 
