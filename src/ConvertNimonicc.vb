@@ -191,7 +191,9 @@ Public Class ConvertNimonicc
                         Return False
                     End If
                 Else
-                    CircuitElementEnd(NimoniccData, ConvElement, LadCampasData, startRowNo)
+                    If CircuitElementEnd(NimoniccData, ConvElement, LadCampasData, startRowNo) = False Then
+                        Return False
+                    End If
                 End If
             End If
         End While
@@ -306,7 +308,11 @@ Public Class ConvertNimonicc
 
         ' Moving down a row has to stay within the row limit checked in UpdateMaxRowNo.
         ConvElement.RowNo = ConvElement.RowNo + 1
-        If UpdateMaxRowNo(ConvElement, StartRowNo) = False Then
+        Dim limitStartRowNo As Integer = StartRowNo
+        If StartRowNo = -1 Then
+            limitStartRowNo = ConvElement.RowNo
+        End If
+        If UpdateMaxRowNo(ConvElement, limitStartRowNo) = False Then
             Return False
         End If
         beforeEndColNumber = ConvElement.ColNo - 1
