@@ -452,9 +452,10 @@ Partial Public Interface IL5A_STP
         ''' </summary>
         Public Function Load(ByVal Path As String) As Boolean
             Dim flg As Boolean = False
-            Dim fs As New IO.FileStream(Path, IO.FileMode.Open)
+            Dim fs As IO.FileStream = Nothing
 
             Try
+                fs = New IO.FileStream(Path, IO.FileMode.Open, IO.FileAccess.Read)
                 Dim xserializer As New Xml.Serialization.XmlSerializer(GetType(PatternData))
                 Dim pattern = DirectCast(xserializer.Deserialize(fs), PatternData)
                 Me.PTN_PNAME = pattern.PTN_PNAME
