@@ -97,7 +97,6 @@ Public Class LAD_Base
             workDllType = IL5A_Host.ModelDLLReference.GetSeriesByModel(_WorkData.SystemData.GetModel)
             paraVer = _WorkData.SystemData.PARA_VER
         End If
-        paraVer = _WorkData.SystemData.PARA_VER
         Dim NimonicData() As String = Nothing
 
         ' The stages run in order and stop at the first failure. Compilation is never attempted
