@@ -300,6 +300,7 @@ Partial Public Class MDIParent
             paraData = GetParaDataDLL(PARA_VER, False, True)
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
@@ -507,6 +508,7 @@ Partial Public Class MDIParent
             paraData = GetParaDataDLL(PARA_VER, False, True)
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
