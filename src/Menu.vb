@@ -114,7 +114,7 @@ Public Class Menu
     ''' <summary>一括変換--フォルダ選択</summary>
     Private Sub LinkLabelPatternAllFile_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelPatternAllFile.LinkClicked
         'ディレクトリー検索パターンを定義
-        Dim pattern() As String = New String() {"^PTN[0-9]{3}.p5p$", "^PTN[0-9]{3}.5pp$"}
+        Dim pattern() As String = New String() {"^PTN[0-9]{3}\.p5p$", "^PTN[0-9]{3}\.5pp$"}
         Dim files() As String = New String() {}
         Dim isTargetExist As Boolean = False
         Dim isDetected As Boolean = False
