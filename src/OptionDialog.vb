@@ -54,15 +54,16 @@ Public Class OptionDialog
     ''' OK.
     ''' </summary>
     Private Sub ButtonRef_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonGreenRef.Click, ButtonRef.Click, ButtonErrRef.Click, ButtonPTNRef.Click
-        Dim dialog As New System.Windows.Forms.FolderBrowserDialog
-        Dim btn As Button
-        btn = CType(sender, Button)
-        Dim txt As TextBox = CType(btn.Tag, TextBox)
-        dialog.SelectedPath = txt.Text
-        dialog.Description = CStr(txt.Tag)
-        If dialog.ShowDialog() = DialogResult.OK Then
-            txt.Text = dialog.SelectedPath
-        End If
+        Using dialog As New System.Windows.Forms.FolderBrowserDialog
+            Dim btn As Button
+            btn = CType(sender, Button)
+            Dim txt As TextBox = CType(btn.Tag, TextBox)
+            dialog.SelectedPath = txt.Text
+            dialog.Description = CStr(txt.Tag)
+            If dialog.ShowDialog() = DialogResult.OK Then
+                txt.Text = dialog.SelectedPath
+            End If
+        End Using
     End Sub
 
     ''' <summary>
