@@ -571,7 +571,7 @@ Partial Public Module ConvertMethod
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function ReferDRegisterByDREG_UT3(ByVal DREG As Integer) As DConverterInfo
-        Dim Dtable As List(Of DConverterInfo) = GetUTAConvTableD_UT3()
+        Dim Dtable As List(Of DConverterInfo) = If(GetUTAConvTableD_UT3(), New List(Of DConverterInfo))
         Dim Dfind As DConverterInfo
         Dim i As Integer
         For i = 0 To Dtable.Count - 1
