@@ -151,16 +151,33 @@ Public Class PatternTests
     End Sub
 
     <Fact>
+    Public Sub FallingSegmentInRateModeKeepsAPositiveRate()
+        Dim folder As String = ConvertTests.NewFolder()
+        Dim file As GreenPattern.typeEnhancePatternFile = EnhancedFile("RATE", {Segment(0, 0, 0)})
+        file.lData(6) = 1           ' segments set by ramp rate
+        file.uPattern(0).lTMRT = 1  ' 25.0 down to 0.0 at 0.1 a minute: 250 minutes, over the 5999 cap
+        Dim source As String = ConvertTests.WriteFile(IO.Path.Combine(folder, "rate.p5p"), file)
+        SetFolders(folder, folder)
+        Run("LinkLabelPatternFile", DialogRobot.ChooseFile(source), DialogRobot.Reply(DialogResult.OK), DialogRobot.Reply(DialogResult.Yes),
+            DialogRobot.ChooseFile(IO.Path.Combine(folder, "rate.5pt")))
+
+        Dim seg1 As Dictionary(Of String, String) = Values(Saved(IO.Path.Combine(folder, "rate.5pt")).PROG_SEG(0).paramInfo)
+        Assert.Equal({"5999", "3"}, {seg1("PNO_SEG_TIME"), seg1("PNO_SEG_TMRT")})
+    End Sub
+
+    <Fact>
     Public Sub FolderOfPatternFilesBecomes5ptFilesAfterAskingToReplace()
         Dim source As String = ConvertTests.NewFolder()
         Dim target As String = ConvertTests.NewFolder()
         ConvertTests.WriteFile(IO.Path.Combine(source, "PTN001.p5p"), EnhancedFile("FIRST", Segments()))
         ConvertTests.WriteFile(IO.Path.Combine(source, "PTN002.p5p"), EnhancedFile("SECOND", {Segment(300, 15, 0)}))
+        ConvertTests.WriteFile(IO.Path.Combine(source, "PTN003_p5p"), EnhancedFile("COPY", Segments()))  ' not a pattern file name
         IO.File.WriteAllText(IO.Path.Combine(target, "PTN002.5pt"), "old")
         SetFolders(source, target)
         Dim robot As DialogRobot = Run("LinkLabelPatternAllFile", DialogRobot.ChooseFolder(), DialogRobot.Reply(DialogResult.OK), DialogRobot.Reply(DialogResult.Yes),
                                        DialogRobot.ChooseFolder(), DialogRobot.Reply(DialogResult.Yes))
         Assert.Equal(DialogRobot.Resource("MSG_Q_PTN_ALLSAVE_DELPTN"), robot.Messages.Last())
+        Assert.DoesNotContain(DialogRobot.Resource("MSG_E_CONVERTFILE_READ"), robot.Messages)
 
         Dim first As IL5A_STP.PatternData = Saved(IO.Path.Combine(target, "PTN001.5pt"))
         Assert.Equal("FIRST", first.PTN_PNAME)
