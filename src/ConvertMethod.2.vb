@@ -586,7 +586,6 @@ Partial Public Module ConvertMethod
             Case Alarm_Type.HANTEITYPE.Type_REIJI
                 alarm = Check_Alarm_Hantei_REIJI(Value)
             Case Alarm_Type.HANTEITYPE.non
-                '1.34.00a_SXX_S5-447 20131219
                 Dim flg As Boolean = True
                 ' Value is copied as is unless an exclusion below clears flg. An excluded
                 ' entry returns empty with no error entry.
@@ -622,11 +621,8 @@ Partial Public Module ConvertMethod
                     flg = False
                 End If
                 If flg Then
-                    '1.34.00E_S5-1042 20140314_START
                     alarm = Value.ToString
-                    '1.34.00E_S5-1042 20140314_END
                 End If
-                '//1.34.00a_SXX_S5-447 20131219
         End Select
         Return alarm
     End Function
@@ -798,14 +794,12 @@ Partial Public Module ConvertMethod
         ' 0 returns empty while 1 maps to "0". 21 to 31, 32, 39 to 42 and anything outside 0
         ' to 48 also return empty.
         Select Case Value
-            '1.34.00C_S5-894 20140310_START
             Case 0, _
                  21 To 31
                 '値は変換しない
             Case 1 To 10, _
                  33 To 38
 
-                '1.34.00C_S5-894 20140310_END
                 alarm = 0.ToString
             Case 11 To 20, _
                  43 To 48
@@ -908,14 +902,12 @@ Partial Public Module ConvertMethod
             Dim keinum As Integer = 914 + tani
             Dim D As Integer = 230 + tani
             Dim Alm As Integer = 301 + tani
-            '1.34.00A_SXX_S5-437 20131023_START
             Dim IR_FLAG As Boolean
             If CheckUT420_Enhance(_OldData.lSystem) Or CheckUT450_Enhance(_OldData.lSystem) Then
                 IR_FLAG = True
             Else
                 IR_FLAG = False
             End If
-            '1.34.00A_SXX_S5-437 20131023_END
 
             If GetAlarmConditionA(_OldData.lData(keinum)) Then
                 ' ext is always 0 in this range because the hundreds digit is 1, so False is
@@ -923,11 +915,10 @@ Partial Public Module ConvertMethod
                 If check_alarmcondition2_3(_OldData, keinum, SystemData, ext = 1 _
                                            ) Then
                     '1.32.05_同一アラーム/同一警報について20121225_START
-                    Return String.Empty '1.32.05c_SXX S5-185 20130307
+                    Return String.Empty
                 Else
                     '1.32.05_同一アラーム/同一警報について20121225_END
 
-                    '1.34.00A_SXX_S5-437 20131023_START
                     If IR_FLAG Then
                         '配列の特性上Alarm_Typeの記述ミスに対するAlarm_SpやAlarm_Sp2での値の設定がなるべく行われないように同一で設定してしまう配列を通過させる
                         alarm = _OldData.lData(D).ToString
@@ -938,10 +929,8 @@ Partial Public Module ConvertMethod
                         ' tani).
                         alarm = _OldData.lData(Alm + ext_ctm * (CheckNum Mod 10 - 1)).ToString
                     End If
-                    '1.34.00A_SXX_S5-437 20131023_END
                 End If
             ElseIf GetAlarmConditionB(_OldData.lData(keinum)) Then
-                '1.34.00A_SXX_S5-437 20131023_START
                 If IR_FLAG Then
                     ' Condition B takes the same source value negated. If neither condition A
                     ' nor B holds, the result stays empty.
@@ -949,7 +938,6 @@ Partial Public Module ConvertMethod
                 Else
                     alarm = (_OldData.lData(Alm + ext_ctm * (CheckNum Mod 10 - 1)) * -1).ToString
                 End If
-                '1.34.00A_SXX_S5-437 20131023_END
             End If
         ElseIf CheckNum >= 12211 And CheckNum <= 12218 Or _
                CheckNum >= 12221 And CheckNum <= 12228 Or _
@@ -991,7 +979,7 @@ Partial Public Module ConvertMethod
                 If check_alarmcondition2_3(_OldData, keinum, SystemData, ext = 1 _
                                            ) Then
                     '1.32.05_同一アラーム/同一警報について20121225_START
-                    Return String.Empty '1.32.05c_SXX S5-185 20130307
+                    Return String.Empty
                 Else
                     '1.32.05_同一アラーム/同一警報について20121225_END
                     alarm = _OldData.lData(D + ext_ctm * (CheckNum Mod 10 - 1)).ToString

@@ -484,7 +484,6 @@ Partial Public Module ConvertMethod
     Private Function Change_MSG_UP5x(ByVal CheckNum As Integer, _
                              ByVal _OldData As MDIParent.OldData) As String
         '-----------------------------
-        'error 39484
         ' 20040916
         ' Message変換をBCD⇒ASCIIに変更。
         'Change_MSG_BCD
@@ -532,7 +531,6 @@ Partial Public Module ConvertMethod
             End If
         Next i
 
-        'error 39484
         '20040916
         'UP5AのMessageは全てスペースを入力
         strdata = strdata.Trim

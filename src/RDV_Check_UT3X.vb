@@ -196,7 +196,7 @@ Public Class RDV_Check_UT3X
                     If _rdv_Value = "0" Then
                         ret = RDVCheckResult.Not_Write
                     Else
-                        ret = RDVCheckResult.Can_Write_RDV    ' #11076
+                        ret = RDVCheckResult.Can_Write_RDV
                     End If
                     _rdv_isFirstPara = False
                 Else
