@@ -1,5 +1,5 @@
 ''' <summary>
-''' Thin wrapper over Decrela. Every library call goes through FunctionCall, which picks the member
+''' Thin wrapper over ParameterTableNativeMethods. Every library call goes through FunctionCall, which picks the member
 ''' by family, version and function name, and turns the integer result into True only when it is 0.
 ''' </summary>
 Public Class Base
@@ -57,12 +57,12 @@ Public Class Base
             ' Any family other than UT5xA or UT3xA, including an unresolved None, yields the UP5x
             ' version.
             If GetDLLType(dllType) = IL5A_Host.DLLType.UT5xA Then
-                Return Decrela.MAX_NPTPAR_VER_UT5x
+                Return ParameterTableNativeMethods.MAX_NPTPAR_VER_UT5x
             End If
             If GetDLLType(dllType) = IL5A_Host.DLLType.UT3xA Then
-                Return Decrela.MAX_NPTPAR_VER_UT3x
+                Return ParameterTableNativeMethods.MAX_NPTPAR_VER_UT3x
             End If
-            Return Decrela.MAX_NPTPAR_VER_UP5x
+            Return ParameterTableNativeMethods.MAX_NPTPAR_VER_UP5x
         End Get
     End Property
 #End Region
@@ -70,8 +70,8 @@ Public Class Base
 #Region "コンストラクタ"
 
     Public Sub New()
-        _type = GetType(Decrela)
-        ' Requires Decrela to have a public parameterless constructor. Every later call is an
+        _type = GetType(ParameterTableNativeMethods)
+        ' Requires ParameterTableNativeMethods to have a public parameterless constructor. Every later call is an
         ' instance call on this object.
         _instance = _type.InvokeMember(Nothing, System.Reflection.BindingFlags.CreateInstance, Nothing, Nothing, Nothing)
     End Sub
@@ -187,15 +187,15 @@ Public Class Base
     Public Function NPTPAR_LIST(Optional ByVal x_dllType As IL5A_Host.DLLType = IL5A_Host.DLLType.None) As String()
         Select Case Me.GetDLLType(x_dllType)
             Case IL5A_Host.DLLType.UT5xA
-                Return Decrela.NPTPAR_LIST_UT5x
+                Return ParameterTableNativeMethods.NPTPAR_LIST_UT5x
             Case IL5A_Host.DLLType.UT3xA
-                Return Decrela.NPTPAR_LIST_UT3x
+                Return ParameterTableNativeMethods.NPTPAR_LIST_UT3x
             Case IL5A_Host.DLLType.UP5xA
-                Return Decrela.NPTPAR_LIST_UP5x
+                Return ParameterTableNativeMethods.NPTPAR_LIST_UP5x
             ' None and any unlisted family fall back to the UT5x list here, while
             ' GetMAX_NPTPAR_VER falls back to UP5x.
             Case Else
-                Return Decrela.NPTPAR_LIST_UT5x
+                Return ParameterTableNativeMethods.NPTPAR_LIST_UT5x
         End Select
     End Function
 

@@ -2,7 +2,7 @@
 # Stand-in for the native parameter-table libraries (Table\NPTPAR10102.dll, Table\UT3_PAR10202.dll,
 # Table\UP5_PAR10103.dll) under Mono: builds nptpar.c into OUTDIR/Table as three separate copies,
 # puts each family's data file beside its copy, and writes OUTDIR/EXE.config with the <dllmap> and
-# <dllentry> entries for every entry bound in src/Decrela.vb that the library exports. The config
+# <dllentry> entries for every entry bound in src/ParameterTableNativeMethods.vb that the library exports. The config
 # file is generated: an existing one is replaced entirely. The project's App.config is not used.
 #
 # Usage: stubs/nptpar/build.sh OUTDIR [EXE]     (EXE defaults to jpcowelbetorisUTAConv.exe)
@@ -10,7 +10,7 @@ set -e
 here=$(cd "$(dirname "$0")" && pwd)
 out=${1:?usage: build.sh OUTDIR [EXE]}
 exe=${2:-jpcowelbetorisUTAConv.exe}
-decl=$here/../../src/Decrela.vb
+decl=$here/../../src/ParameterTableNativeMethods.vb
 [ -f "$decl" ] || { echo "build.sh: $decl not found" >&2; exit 1; }
 
 mkdir -p "$out/Table"

@@ -1,5 +1,5 @@
 /*
- * Stand-in for the native parameter-table libraries that src/Decrela.vb binds
+ * Stand-in for the native parameter-table libraries that src/ParameterTableNativeMethods.vb binds
  * (Table\NPTPAR10102.dll, Table\UT3_PAR10202.dll, Table\UP5_PAR10103.dll). It is not the original:
  * one plain C source, built three times by build.sh. Each copy reads the data file beside itself
  * (same base name, extension .txt; format in the header of each .txt) on its first call.

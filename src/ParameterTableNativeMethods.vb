@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 ''' prefix. The prefix alone decides which library a call reaches, so callers choose the table by
 ''' picking the method name.
 ''' </summary>
-Public Class Decrela
+Public Class ParameterTableNativeMethods
 
     ''' <summary>
     ''' The digits of the version, without R and dots, form the library file name and the method
@@ -279,7 +279,7 @@ Public Class Decrela
 
     ' +------------------------------------------------------------------+
     ' |
-    ' |    To UT#02 Decrela
+    ' |    To UT3
     ' |
     ' +------------------------------------------------------------------+
     <DllImport("Table\UT3_PAR10202.dll", EntryPoint:="_PAR_GetLoop@8", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> _
