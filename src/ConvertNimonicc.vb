@@ -75,7 +75,7 @@ Public Class ConvertNimonicc
             ' is emitted as an NLL line.
             If substanceOwner.isCheckTargetRow(LadCampasData, cnt) = False Then
 
-                If LadCampasData.CellInfo(cnt, 0).commandNo = 8 Then
+                If LadCampasData.CellInfo(cnt, 0).commandNo = LAD_Base.CommandNoList.Comment Then
                     If String.IsNullOrEmpty(LadCampasData.RowComment(cnt)) = False Then
                         AddNimoniccData(NimoniccData, CMD_NLL & Space(1) & LadCampasData.RowComment(cnt))
                     End If
@@ -150,7 +150,7 @@ Public Class ConvertNimonicc
                 ' An empty cell moves one column and must carry a vertical line. A command moves
                 ' by its full width, and with no vertical line the scan simply carries on to the
                 ' right.
-                If b.Value.CmdNo = 0 Then
+                If b.Value.CmdNo = LAD_Base.CommandNoList.None Then
 
                     checkNum = ConvElement.ColNo - LadCampasData.CellInfo(ConvElement.RowNo, ConvElement.ColNo).myOrder + b.Value.UseCellNum
 
@@ -184,7 +184,7 @@ Public Class ConvertNimonicc
                     ' These command numbers set startRowNo to -1, which makes
                     ' SearchElementStartColIndex treat the next row as a new start: the branch
                     ' must then reach column 0, and the block state is reset.
-                    If b.Value.CmdNo = 58 Or b.Value.CmdNo = 1142 Then
+                    If b.Value.CmdNo = LAD_Base.CommandNoList.CNTCommand Or b.Value.CmdNo = LAD_Base.CommandNoList.ShiftCommand Then
                         startRowNo = -1
                     End If
                     If SearchElementStartColIndex(NimoniccData, ConvElement, LadCampasData, startRowNo) = False Then
@@ -223,11 +223,11 @@ Public Class ConvertNimonicc
 
         row = LadCampasData.GetOneCircuitRowArea(ConvElement.RowNo)
 
-        While RowNo < 200
+        While RowNo < IL5A_LAD.L5A_DataLadder.LADDER_ROW_COUNT
 
             ' Reaching an empty cell, or a row past the circuit, is only a clean end when nothing
             ' was passed on this row.
-            If LadCampasData.CellInfo(RowNo, ColNo).commandNo = 0 Or RowNo > ConvElement.ConvertEndRowNo Then
+            If LadCampasData.CellInfo(RowNo, ColNo).commandNo = LAD_Base.CommandNoList.None Or RowNo > ConvElement.ConvertEndRowNo Then
                 If ColNo = ConvElement.ColNo Then
                     Return PushState.NotExistPush
                 Else
@@ -269,7 +269,7 @@ Public Class ConvertNimonicc
 
         ' Allows at most 16 nested pushes. The saved value is the column where AddPUSHCmd later
         ' resumes.
-        If ConvElement.PushCount <= 16 Then
+        If ConvElement.PushCount <= LAD_Base.PUSH_MAXCOUNT Then
             ReDim Preserve ConvElement.PushBuffer(ConvElement.PushCount - 1)
 
             ConvElement.PushBuffer(ConvElement.PushCount - 1) = ConvElement.ColNo
@@ -286,7 +286,7 @@ Public Class ConvertNimonicc
             ' A circuit may span at most 15 rows below its start row. For example, start 10 allows
             ' up to row 24, and row 25 fails. The check runs only when a new deepest row is
             ' reached.
-            If ConvElement.RowNo - StartRowNo < 15 Then
+            If ConvElement.RowNo - StartRowNo < LAD_Base.CIRCUIT_MAXROWNUM Then
                 ConvElement.MaxRowNo = ConvElement.RowNo
                 Return True
             Else
@@ -323,7 +323,7 @@ Public Class ConvertNimonicc
 
             ' An empty cell right away means nothing lies to the left on this row. An empty cell
             ' after walking over a command means the branch is not closed.
-            If (b.Value.CmdNo = 0) Then
+            If (b.Value.CmdNo = LAD_Base.CommandNoList.None) Then
                 If (hikka_ColNo_flg) Then
                     Return False
                 Else
@@ -334,7 +334,7 @@ Public Class ConvertNimonicc
 
             ' Leaving a non-1 command on the way left steps the flag back one level: OR becomes LD
             ' and AND becomes OR. Ending on AND fails below.
-            If (b.Value.CmdNo <> 1) Then
+            If (b.Value.CmdNo <> LAD_Base.CommandNoList.ConnectLine) Then
                 If (ConvElement.FLAGState = LAD_Base.FlagList.OR_FLG) Then
                     ConvElement.FLAGState = LAD_Base.FlagList.LD_FLG
                 ElseIf (ConvElement.FLAGState = LAD_Base.FlagList.AND_FLG) Then
@@ -687,7 +687,7 @@ Start_Return:
         While (ColNo <= UBound(LadCampasData.CellInfo, 2))
             DowmLine = LadCampasData.CellInfo(RowNo, ColNo).isDownLine
 
-            If (LadCampasData.CellInfo(RowNo, ColNo).commandNo = 0) Then
+            If (LadCampasData.CellInfo(RowNo, ColNo).commandNo = LAD_Base.CommandNoList.None) Then
                 If (RowNo = ConvElement.RowNo) Then
                     Return False
                 End If
