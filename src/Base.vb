@@ -483,7 +483,7 @@ Public Class Base
 
         ' A type of 12 is reported as failure even when the library returned 0. paraType is still
         ' set to 12.
-        If paraType = 12 Then
+        If paraType = IL5A_Host.TE_PARA_TYPE.type_DREG Then
             Return False
         End If
 

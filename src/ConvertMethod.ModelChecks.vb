@@ -49,9 +49,9 @@ Partial Public Module ConvertMethod
                     Case 2401 To 2402
                         RetStr = Change_CT_CTc(_OldData, convType)
                     Case 21001 To 21013
-                        RetStr = Change_GroupR(_OldData, convType, _OldData.lData(493))
+                        RetStr = Change_GroupR(_OldData, convType, _OldData.lData(GRegNo.G01_CALEFF_number))
                     Case 21101 To 21113
-                        RetStr = Change_GroupR(_OldData, convType, _OldData.lData(693))
+                        RetStr = Change_GroupR(_OldData, convType, _OldData.lData(GRegNo.G03_CALEFF_number))
                     Case 23001 To 23023
                         RetStr = Change_In_Out_LineParameter(convType, _OldData)
                 End Select
@@ -62,7 +62,7 @@ Partial Public Module ConvertMethod
         ' decimal-point reflection.
         ParaTable(0).KeyName = ParaInfo.paraKeyName
         Host.Set_TS_PARAMETER_TABLEs(ParaTable, "", True)
-        If ParaTable(0).ParaType = 7 Then
+        If ParaTable(0).ParaType = IL5A_Host.TE_PARA_TYPE.type_F32 Then
             RetStr = Host.getDataReflectDp(ParaTable(0).KeyName, RetStr, True, ParaInfo.ParaDecimalPoint)
         End If
 

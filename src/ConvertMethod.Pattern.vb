@@ -202,7 +202,7 @@ Partial Public Module ConvertMethod
         Dim paraData As Double
 
         ' Only ParaType 7 is rescaled; every other type is left as it is.
-        If paraInfo.ParaType <> 7 Then
+        If paraInfo.ParaType <> IL5A_Host.TE_PARA_TYPE.type_F32 Then
             Exit Sub
         End If
 

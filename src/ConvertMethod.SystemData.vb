@@ -603,7 +603,7 @@ Partial Public Module ConvertMethod
 
         ' Type 7 values are reformatted with the parameter's decimal point. Every other type is
         ' returned as produced above.
-        If sysInfo(0).ParaType = 7 Then
+        If sysInfo(0).ParaType = IL5A_Host.TE_PARA_TYPE.type_F32 Then
             sv_String = Host.getDataReflectDp(sysInfo(0).KeyName, sv_String, True, ParaInfo.ParaDecimalPoint)
         End If
 
@@ -711,7 +711,7 @@ Partial Public Module ConvertMethod
         sysInfo(0).KeyName = ParaInfo.paraKeyName
         Host.Set_TS_PARAMETER_TABLEs(sysInfo, "", True)
 
-        If sysInfo(0).ParaType = 7 Then
+        If sysInfo(0).ParaType = IL5A_Host.TE_PARA_TYPE.type_F32 Then
             sv_String = Host.getDataReflectDp(sysInfo(0).KeyName, sv_String, True, ParaInfo.ParaDecimalPoint)
         End If
 

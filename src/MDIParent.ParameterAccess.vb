@@ -93,7 +93,7 @@ Partial Public Class MDIParent
             ' If Low is greater than the upper limit, the loop runs zero times and the method
             ' still returns True.
             For i = Low To SelectionMaxValueIndex
-                If pType = 0 Then
+                If pType = IL5A_Host.TE_PARA_TYPE.type_SELECT Then
                     ' Indices the library rejects are skipped. An entry's position in Items is
                     ' therefore not its selection number, which is kept in Value.
                     If PAR_GetSelectionName(pno, i, selectionItem, dispselection, DLLVersion, IsNoLimit) Then
@@ -116,7 +116,7 @@ Partial Public Class MDIParent
 
                         ItemsLength = ItemsLength + 1
                     End If
-                ElseIf pType = 9 Then
+                ElseIf pType = IL5A_Host.TE_PARA_TYPE.type_BIT Then
                     ' For type 9 the stored Item is the index text itself. Only the display text
                     ' comes from the library.
                     If PAR_GetDispSelection(pno, i, Low, dispselection, DLLVersion) Then
@@ -429,7 +429,7 @@ Partial Public Class MDIParent
             End If
 
             For i = Low To SelectionMaxValueIndex
-                If pType = 0 Then
+                If pType = IL5A_Host.TE_PARA_TYPE.type_SELECT Then
                     If PTN_GetSelectionName(pno, i, selectionItem, dispselection, DLLVersion, IsNoLimit, dllType, a_ptnno, a_segno) Then
                         Dim dispflag As Integer = 0
 
@@ -448,7 +448,7 @@ Partial Public Class MDIParent
 
                         ItemsLength = ItemsLength + 1
                     End If
-                ElseIf pType = 9 Then
+                ElseIf pType = IL5A_Host.TE_PARA_TYPE.type_BIT Then
                     ' Type 9 display text is looked up by parameter number only, without pattern
                     ' or segment.
                     If PAR_GetDispSelection(pno, i, Low, dispselection, DLLVersion) Then
@@ -757,7 +757,7 @@ Partial Public Class MDIParent
             End If
             _Parameter(cnt).Data = Data
             ' Type 8 data keeps its leading and trailing spaces; every other type is trimmed.
-            If ptype <> 8 Then
+            If ptype <> IL5A_Host.TE_PARA_TYPE.type_STRING Then
                 _Parameter(cnt).Data = Data.Trim
             End If
 

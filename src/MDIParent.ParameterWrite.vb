@@ -101,11 +101,11 @@ Partial Public Class MDIParent
 
                             ' Types 0 and 9 go on unchanged. Type 8 is padded. Every other
                             ' type goes through ProcessingDivision.
-                            Case (paraData.paramInfo(i).ParaType = 0) _
-                                Or (paraData.paramInfo(i).ParaType = 9)
+                            Case (paraData.paramInfo(i).ParaType = IL5A_Host.TE_PARA_TYPE.type_SELECT) _
+                                Or (paraData.paramInfo(i).ParaType = IL5A_Host.TE_PARA_TYPE.type_BIT)
 
 
-                            Case (paraData.paramInfo(i).ParaType = 8)
+                            Case (paraData.paramInfo(i).ParaType = IL5A_Host.TE_PARA_TYPE.type_STRING)
 
                                 ' The text is padded with spaces to ParaMaxByteLength - 1
                                 ' characters. With a maximum of 9, "AB" becomes "AB" plus six
@@ -118,7 +118,7 @@ Partial Public Class MDIParent
                                 paraStr = paraData.paramInfo(i).ParaData
                                 ' &HF8 clears the low three bits, so an attribute of &H2B
                                 ' gives &H28.
-                                dataAttr = paraData.paramInfo(i).ParaAttr And &HF8
+                                dataAttr = paraData.paramInfo(i).ParaAttr And IL5A_Host.PARA_ATBBIT.style
 
                                 'Ver3.00 DLL対応_20121204
                                 'パラメータの変換処理
@@ -369,11 +369,11 @@ Partial Public Class MDIParent
                         'データ属性 より文字配列追加 2013/03/31
                         Select Case True
 
-                            Case (paraData.paramInfo(i).ParaType = 0) _
-                                Or (paraData.paramInfo(i).ParaType = 9)
+                            Case (paraData.paramInfo(i).ParaType = IL5A_Host.TE_PARA_TYPE.type_SELECT) _
+                                Or (paraData.paramInfo(i).ParaType = IL5A_Host.TE_PARA_TYPE.type_BIT)
 
 
-                            Case (paraData.paramInfo(i).ParaType = 8)
+                            Case (paraData.paramInfo(i).ParaType = IL5A_Host.TE_PARA_TYPE.type_STRING)
 
                                 ' ParaMaxByteLength must be at least 1 here as well, or
                                 ' PadRight throws.
@@ -382,7 +382,7 @@ Partial Public Class MDIParent
                             Case Else
 
                                 paraStr = paraData.paramInfo(i).ParaData
-                                dataAttr = paraData.paramInfo(i).ParaAttr And &HF8
+                                dataAttr = paraData.paramInfo(i).ParaAttr And IL5A_Host.PARA_ATBBIT.style
 
                                 'Ver3.00 DLL対応_20121204
                                 'パラメータの変換処理
@@ -586,11 +586,11 @@ Partial Public Class MDIParent
                     'データ属性 より文字配列追加 2013/03/31
                     Select Case True
 
-                        Case (paraData.paramInfo(i).ParaType = 0) _
-                            Or (paraData.paramInfo(i).ParaType = 9)
+                        Case (paraData.paramInfo(i).ParaType = IL5A_Host.TE_PARA_TYPE.type_SELECT) _
+                            Or (paraData.paramInfo(i).ParaType = IL5A_Host.TE_PARA_TYPE.type_BIT)
 
 
-                        Case (paraData.paramInfo(i).ParaType = 8)
+                        Case (paraData.paramInfo(i).ParaType = IL5A_Host.TE_PARA_TYPE.type_STRING)
 
                             ' ParaMaxByteLength must be at least 1 for PadRight.
                             paraData.paramInfo(i).ParaData = paraData.paramInfo(i).ParaData.PadRight(paraData.paramInfo(i).ParaMaxByteLength - 1, " "c)
@@ -602,7 +602,7 @@ Partial Public Class MDIParent
                             paraStr = paraData.paramInfo(i).ParaData
                             ' Only the attribute bits above the low three are passed on. &H2B
                             ' becomes &H28.
-                            Call ProcessingDivision(paraData.paramInfo(i).ParaAttr And &HF8, paraStr, paraData.paramInfo(i).ParaData, _L5AWorkData.SystemData.PARA_VER) 'DIVcode
+                            Call ProcessingDivision(paraData.paramInfo(i).ParaAttr And IL5A_Host.PARA_ATBBIT.style, paraStr, paraData.paramInfo(i).ParaData, _L5AWorkData.SystemData.PARA_VER) 'DIVcode
 
 
                     End Select

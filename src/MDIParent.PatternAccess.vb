@@ -279,12 +279,12 @@ Partial Public Class MDIParent
                     .ParaUpper = tmpUPPER
                     .ParaLower = tmpLOWER
                     ' Type 8 data keeps its spaces; every other type is trimmed.
-                    If .ParaType <> 8 Then
+                    If .ParaType <> IL5A_Host.TE_PARA_TYPE.type_STRING Then
                         .ParaData = Trim(.ParaData)
                     End If
                     PAR_GetDPReal(.paramNo, .ParaDecimalPoint, DLLVersion)
                     PAR_GetSize(.paramNo, .ParaMaxByteLength, DLLVersion)
-                    If .ParaType = 0 Or .ParaType = 9 Then
+                    If .ParaType = IL5A_Host.TE_PARA_TYPE.type_SELECT Or .ParaType = IL5A_Host.TE_PARA_TYPE.type_BIT Then
                         If PAR_GetALLSelectionNamesByName(.paraKeyName, .ParaSelectItems, DLLVersion) AndAlso .ParaSelectItems IsNot Nothing Then
                             .ParaSelectNum = .ParaSelectItems.Length
                         End If
@@ -409,9 +409,9 @@ Partial Public Class MDIParent
                 '  IL5A_PAR.TE_PARA_TYPE_NUMBER = 0
                 '  IL5A_PAR.TE_PARA_TYPE_BLOCK_NO = 9
                 '  IL5A_PAR.TE_PARA_TYPE_ABB_INFOMATION = 8
-                If para.ParaType = 0 Or _
-                    para.ParaType = 9 Then
-                ElseIf para.ParaType = 8 Then
+                If para.ParaType = IL5A_Host.TE_PARA_TYPE.type_SELECT Or _
+                    para.ParaType = IL5A_Host.TE_PARA_TYPE.type_BIT Then
+                ElseIf para.ParaType = IL5A_Host.TE_PARA_TYPE.type_STRING Then
                     ' データの長さが足りない場合には空白で埋める。足りている場合にはそのまま、多ければPtnDataStruct_STPの変更が必要
                     para.ParaData = para.ParaData.PadRight(para.ParaMaxByteLength - 1, " "c)
                 Else
@@ -419,9 +419,9 @@ Partial Public Class MDIParent
                     ' VOL1の入力は１０で割ることによりVol.単位に変換を行う
                     Dim beforeData As String
                     beforeData = para.ParaData
-                    ' ParaAttr And 248 (&HF8) clears the low three attribute bits before the
+                    ' Masking with PARA_ATBBIT.style (&HF8) clears the low three attribute bits before the
                     ' attribute is passed on.
-                    Me.ProcessingDivision(para.ParaAttr And 248, beforeData, para.ParaData, paraVer, False, False)
+                    Me.ProcessingDivision(para.ParaAttr And IL5A_Host.PARA_ATBBIT.style, beforeData, para.ParaData, paraVer, False, False)
                 End If
 
                 paraDataInt = ConvertMethod.IntegerToF32WriteData(para.ParaData, para.ParaType, para.ParaDecimalPoint)
