@@ -80,9 +80,9 @@ Partial Public Module ConvertMethod
 
     Private Function CheckUT550_Old(ByVal Model As Integer) As Boolean
 
-        If Model = 6 Or _
-            Model = 38 Or _
-            Model = 70 Then
+        If Model = UT550_0n Or _
+            Model = UT550_1n Or _
+            Model = UT550_2n Then
             Return True
         End If
         Return False
@@ -90,36 +90,36 @@ Partial Public Module ConvertMethod
     End Function
 
     Private Function CheckUT550_Enhance(ByVal Model As Integer) As Boolean
-        If Model = 32774 Or _
-            Model = 32806 Or _
-            Model = 32838 Or _
-            Model = 33030 Or _
-            Model = 33062 Then
+        If Model = UT550E_0n Or _
+            Model = UT550E_1n Or _
+            Model = UT550E_2n Or _
+            Model = UT550E_3n Or _
+            Model = UT550E_4n Then
             Return True
         End If
         Return False
     End Function
 
     Private Function CheckUT551_Enhance(ByVal Model As Integer) As Boolean
-        If Model = 35334 Or _
-            Model = 35622 Or _
-            Model = 37958 Or _
-            Model = 38150 Or _
-            Model = 38182 Then
+        If Model = UT551E_0n Or _
+            Model = UT551E_1n Or _
+            Model = UT551E_2n Or _
+            Model = UT551E_3n Or _
+            Model = UT551E_4n Then
             Return True
         End If
         Return False
     End Function
 
     Private Function CheckUT520_Old(ByVal Model As Integer) As Boolean
-        If Model = 5 Then
+        If Model = UT520_0n Then
             Return True
         End If
         Return False
     End Function
 
     Private Function CheckUT520_Enhance(ByVal Model As Integer) As Boolean
-        If Model = 32773 Then
+        If Model = UT520E_0n Then
             Return True
         End If
         Return False
@@ -127,11 +127,11 @@ Partial Public Module ConvertMethod
 
     Private Function CheckUT450_Enhance(ByVal Model As Integer) As Boolean
 
-        If Model = 33286 Or _
-            Model = 33318 Or _
-            Model = 33350 Or _
-            Model = 33542 Or _
-            Model = 33574 Then
+        If Model = UT450E_0n Or _
+            Model = UT450E_1n Or _
+            Model = UT450E_2n Or _
+            Model = UT450E_3n Or _
+            Model = UT450E_4n Then
             Return True
         End If
         Return False
@@ -139,68 +139,68 @@ Partial Public Module ConvertMethod
     End Function
 
     Private Function CheckUT420_Enhance(ByVal Model As Integer) As Boolean
-        If Model = 33285 Then
+        If Model = UT420E_0n Then
             Return True
         End If
         Return False
     End Function
 
     Private Function CheckUT320_Enhance(ByVal Model As Integer) As Boolean
-        If Model = 32770 Or _
-            Model = 32834 Or _
-            Model = 33026 Then
+        If Model = UT320E_0n Or _
+            Model = UT320E_2n Or _
+            Model = UT320E_3n Then
             Return True
         End If
         Return False
     End Function
 
     Private Function CheckUT350_Enhance(ByVal Model As Integer) As Boolean
-        If Model = 32771 Or _
-            Model = 32835 Or _
-            Model = 33027 Then
+        If Model = UT350E_0n Or _
+            Model = UT350E_2n Or _
+            Model = UT350E_3n Then
             Return True
         End If
         Return False
     End Function
 
     Private Function CheckUT320(ByVal Model As Integer) As Boolean
-        If Model = 2 Or _
-            Model = 66 Then
+        If Model = UT320_0n Or _
+            Model = UT320_2n Then
             Return True
         End If
         Return False
     End Function
 
     Private Function CheckUT350(ByVal Model As Integer) As Boolean
-        If Model = 3 Or _
-            Model = 67 Then
+        If Model = UT350_0n Or _
+            Model = UT350_2n Then
             Return True
         End If
         Return False
     End Function
 
     Private Function CheckUT321(ByVal Model As Integer) As Boolean
-        If Model = 32780 Or _
-            Model = 32844 Or _
-            Model = 33036 Then
+        If Model = UT321E_0n Or _
+            Model = UT321E_2n Or _
+            Model = UT321E_3n Then
             Return True
         End If
         Return False
     End Function
 
     Private Function CheckUT351(ByVal Model As Integer) As Boolean
-        If Model = 32781 Or _
-            Model = 32845 Or _
-            Model = 33037 Then
+        If Model = UT351E_0n Or _
+            Model = UT351E_2n Or _
+            Model = UT351E_3n Then
             Return True
         End If
         Return False
     End Function
 
     Private Function CheckUP550(ByVal Model As Integer) As Boolean
-        If Model = 7 Or _
-            Model = 39 Or _
-            Model = 71 Then
+        If Model = UP550_0n Or _
+            Model = UP550_1n Or _
+            Model = UP550_2n Then
             Return True
         End If
         Return False
@@ -208,9 +208,9 @@ Partial Public Module ConvertMethod
 
     Private Function CheckUP550_Enhance(ByVal Model As Integer) As Boolean
 
-        If Model = 32775 Or _
-            Model = 32807 Or _
-            Model = 32839 Then
+        If Model = UP550E_0n Or _
+            Model = UP550E_1n Or _
+            Model = UP550E_2n Then
             Return True
         End If
         Return False
@@ -225,11 +225,11 @@ Partial Public Module ConvertMethod
 
         ''ラインタイプはA(3)or(4)の判定を行う　UP5とはMSコード最終分解桁数(縦限により8桁UP5　9桁UP5x)が異なる
 
-        If Model = 33542 Or Model = 33030 Or Model = 38150 Then
+        If Model = UT450E_3n Or Model = UT550E_3n Or Model = UT551E_3n Then
             '縦限3
             Return 3
 
-        ElseIf Model = 33574 Or Model = 33062 Or Model = 38182 Then
+        ElseIf Model = UT450E_4n Or Model = UT550E_4n Or Model = UT551E_4n Then
             '縦限4
             Return 4
 
