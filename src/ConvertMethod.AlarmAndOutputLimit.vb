@@ -706,7 +706,7 @@ Partial Public Module ConvertMethod
         If Value >= 0 And Value <= dat.Count - 1 Then
             If dat(Value) >= 0 Then
                 If dat(Value) = 99 Then
-                    Dim Sqkmode As Integer = Get_Control_Type(lSystem)
+                    Dim ctlType As Integer = Get_Control_Type(lSystem)
                     Dim TlPar As IL5A_Host.TS_PARAMETER_TABLE() = New IL5A_Host.TS_PARAMETER_TABLE(0) {}
                     TlPar(0).Initialize()
                     If SystemData.CTLMD = 4 Then
@@ -721,7 +721,7 @@ Partial Public Module ConvertMethod
                         ' When CTLMD is not 4, the four ExcData numbers give empty with no
                         ' error entry.
                         If Not (ChangeValue = ExcData(0) Or ChangeValue = ExcData(1) Or ChangeValue = ExcData(2) Or ChangeValue = ExcData(3)) Then
-                            If Sqkmode = Control_Type.ItiHirei Or Sqkmode = Control_Type.IhiHirei_LPS24V Then '位置速度I-P変調
+                            If ctlType = Control_Type.ItiHirei Or ctlType = Control_Type.IhiHirei_LPS24V Then '位置速度I-P変調
                                 ' Only 30 or 31 can reach here, so the Else branch means 31.
                                 If Value = 30 Then
                                     alarm = 27.ToString 'UCAILO
@@ -746,7 +746,7 @@ Partial Public Module ConvertMethod
                         ' With CTLMD 4, only the ExcData numbers go through the
                         ' controller-type check; all other numbers go straight to 15 or 16.
                         If ExcData.Contains(ChangeValue) Then '特殊
-                            If Sqkmode = Control_Type.ItiHirei Or Sqkmode = Control_Type.IhiHirei_LPS24V Then '位置速度I-P変調
+                            If ctlType = Control_Type.ItiHirei Or ctlType = Control_Type.IhiHirei_LPS24V Then '位置速度I-P変調
                                 If Value = 30 Then
                                     alarm = 27.ToString 'UCAILO
                                 Else

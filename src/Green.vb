@@ -93,7 +93,7 @@ Public Class Green
 
             '運転パラメータ読み込み
             Dim DATA As String
-            Dim logging1, logging2, convert As String
+            Dim highChar, lowChar, convert As String
             DATA = String.Empty
 
             Dim idx As Integer
@@ -106,16 +106,16 @@ Public Class Green
                 ' gives eight hex digits, and only the last four are kept.
                 convert = Strings.Right("0000" & Hex(ReadData_Para.lData(REC_START_ADDRESS - 1 + idx)), 4)
 
-                logging1 = Chr("&H" + Mid(convert, 1, 2))
+                highChar = Chr("&H" + Mid(convert, 1, 2))
                 ' Zero bytes are skipped rather than ending the text, so characters after a zero
                 ' are still kept.
-                If (logging1 <> Chr(0)) Then
-                    DATA = DATA & logging1
+                If (highChar <> Chr(0)) Then
+                    DATA = DATA & highChar
                 End If
 
-                logging2 = Chr("&H" + Mid(convert, 3, 2))
-                If (logging2 <> Chr(0)) Then
-                    DATA = DATA & logging2
+                lowChar = Chr("&H" + Mid(convert, 3, 2))
+                If (lowChar <> Chr(0)) Then
+                    DATA = DATA & lowChar
                 End If
             Next
             ReadData_File.sParameter = DATA

@@ -828,14 +828,14 @@ Partial Public Class MDIParent
         ' When _base is Nothing the index is always -1. The list is then enumerated again and
         ' appended to the cache on every call.
         If index = -1 Then
-            Dim dwpNo As Integer = 0
-            Dim dwpName As String = String.Empty
+            Dim resourceIndex As Integer = 0
+            Dim resourceText As String = String.Empty
             ' Resource numbers are read upward from 0 until the call returns False. The lookup
             ' uses the arguments as they were passed, not the resolved type and version.
-            While (PAR_GetResorceInfo(0, dwpNo, dwpName, DLLVersion, dllType))
+            While (PAR_GetResorceInfo(0, resourceIndex, resourceText, DLLVersion, dllType))
                 ' DBC格納用配列にパラメータを格納する
-                ret.Add(dwpName, "|")
-                dwpNo += 1
+                ret.Add(resourceText, "|")
+                resourceIndex += 1
             End While
 
             Dim manData As New ManageNeptune

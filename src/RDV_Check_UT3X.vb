@@ -164,12 +164,12 @@ Public Class RDV_Check_UT3X
 
                     ' A non-empty result from the special-value conversion replaces the raw
                     ' value; an empty or Nothing result keeps Value as given.
-                    Dim rDate As String = ConvertMethod.Change_SpecialValue_UT3X(WorkData, ParaInfo, UTAConvTable_UT3x, _OldData, ConvErrorList)
+                    Dim convertedValue As String = ConvertMethod.Change_SpecialValue_UT3X(WorkData, ParaInfo, UTAConvTable_UT3x, _OldData, ConvErrorList)
 
-                    If String.IsNullOrEmpty(rDate) Then
+                    If String.IsNullOrEmpty(convertedValue) Then
                         _rdv_Value = Value
                     Else
-                        _rdv_Value = rDate
+                        _rdv_Value = convertedValue
                     End If
 
                     _rdv_No = pNo

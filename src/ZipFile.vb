@@ -117,7 +117,7 @@ Public Class ZipFile
 
         Dim ci As CultureInfo = Thread.CurrentThread.CurrentUICulture
         Dim zipEntry As ZipEntry
-        Dim appleName = Path.GetFileName(fileName)
+        Dim targetName = Path.GetFileName(fileName)
         Dim tmpExtention = Path.GetExtension(fileName)
         ' This returns -1 when a constructor failed before entries were read.
         If (IsNothing(zipEntries)) Then Return -1
@@ -129,7 +129,7 @@ Public Class ZipFile
             ' under the current UI culture.
             If (Extention = False) Then
                 comprFile = Path.GetFileName(zipEntry.Name)
-                If (comprFile.ToLower(ci).Equals(appleName.ToLower(ci))) Then
+                If (comprFile.ToLower(ci).Equals(targetName.ToLower(ci))) Then
                     Return index
                 End If
             Else
