@@ -229,7 +229,7 @@ Partial Public Module ConvertMethod
         If SystemData.CTLMD = 4 Then
             ' Data is compared as a string, so a Nothing value would throw on Equals. With
             ' CTLMD 4, only types "0" and "4" yield a value; any other type returns empty.
-            If CType(TlPar(0).Data, String).Equals(0.ToString) Then
+            If TlPar(0).Data.Equals(0.ToString) Then
                 ' The generic lookups run first, and the Select below then replaces the result
                 ' for its own codes. For those codes the generic lookups return empty anyway.
                 outlimt = OUTLimit_CheckNum1(CheckNum, _oldData)
@@ -270,7 +270,7 @@ Partial Public Module ConvertMethod
                     Case 14218 'PV1下下限アラームSP
                         outlimt = _oldData.lData(684).ToString
                 End Select
-            ElseIf CType(TlPar(0).Data, String).Equals(4.ToString) Then
+            ElseIf TlPar(0).Data.Equals(4.ToString) Then
                 outlimt = OUTLimit_CheckNum1(CheckNum, _oldData)
                 If outlimt.Equals(String.Empty) Then
                     outlimt = OUTLimit_CheckNum2(CheckNum, _oldData)
@@ -287,7 +287,7 @@ Partial Public Module ConvertMethod
                         outlimt = _oldData.lData(Flag - 1).ToString
                 End Select
             End If
-        ElseIf CType(TlPar(0).Data, String).Equals(4.ToString) Then
+        ElseIf TlPar(0).Data.Equals(4.ToString) Then
             'RC500、HA400D
             Select Case CheckNum
                 Case 14100
@@ -303,8 +303,8 @@ Partial Public Module ConvertMethod
                     End If
                     outlimt = _oldData.lData(Flag - 1).ToString
             End Select
-        ElseIf CType(TlPar(0).Data, String).Equals(0.ToString) Or CType(TlPar(0).Data, String).Equals(5.ToString) Or _
-            CType(TlPar(0).Data, String).Equals(6.ToString) Or CType(TlPar(0).Data, String).Equals(7.ToString) Then
+        ElseIf TlPar(0).Data.Equals(0.ToString) Or TlPar(0).Data.Equals(5.ToString) Or _
+            TlPar(0).Data.Equals(6.ToString) Or TlPar(0).Data.Equals(7.ToString) Then
 
             ' Types "0", "5", "6" and "7" handle only 14100, 14110 and 14111 to 14118. Any
             ' other type or code returns empty.
@@ -731,7 +731,7 @@ Partial Public Module ConvertMethod
                             Else '均等(正)IHI型時エラー()
                                 ' Type "4" has no counterpart here, so NoValue is logged and
                                 ' the result stays empty.
-                                If CType(TlPar(0).Data, String).Equals(4.ToString) Then
+                                If TlPar(0).Data.Equals(4.ToString) Then
                                     convErrorList.Add(New ConvErrorInfo(Parainfo.paraKeyName, Value.ToString, Parainfo.ParaData, ConvErrorType.NoValue))
                                 Else
                                     If Value = 30 Then
@@ -753,7 +753,7 @@ Partial Public Module ConvertMethod
                                     alarm = 28.ToString 'LCAILO
                                 End If
                             Else '均等(正)IHI型時エラー()
-                                If CType(TlPar(0).Data, String).Equals(4.ToString) Then
+                                If TlPar(0).Data.Equals(4.ToString) Then
                                     convErrorList.Add(New ConvErrorInfo(Parainfo.paraKeyName, Value.ToString, Parainfo.ParaData, ConvErrorType.NoValue))
                                 Else
                                     If Value = 30 Then

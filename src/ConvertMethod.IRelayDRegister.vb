@@ -61,9 +61,9 @@ Partial Public Module ConvertMethod
                         PortInfo = Nothing
                         '' set converter info
                         PortInfo.IRELAY = CInt(temp(0))
-                        PortInfo.Mark = CStr(temp(1))
+                        PortInfo.Mark = temp(1)
                         PortInfo.IConvNum = CInt(temp(2))
-                        PortInfo.KeyName = CStr(temp(3))
+                        PortInfo.KeyName = temp(3)
                         '' add list
                         PortInfoList.Add(PortInfo)
                     End If '' end if
@@ -434,9 +434,9 @@ Partial Public Module ConvertMethod
                         PortInfo = Nothing
                         '' set converter info
                         PortInfo.DREG = CInt(temp(0))
-                        PortInfo.Mark = CStr(temp(1))
+                        PortInfo.Mark = temp(1)
                         PortInfo.DConvNum = CInt(temp(2))
-                        PortInfo.KeyName = CStr(temp(3))
+                        PortInfo.KeyName = temp(3)
                         '' add list
                         PortInfoList.Add(PortInfo)
                     End If '' end if

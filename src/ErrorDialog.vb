@@ -563,7 +563,7 @@ Public Class ErrorDialog
         ElseIf pos_flg = StringAlignment.Center Then
             pos = CSng(left_x_line + (right_x_line - left_x_line) / 2 - headerSize.Width / 2)
         ElseIf pos_flg = StringAlignment.Far Then
-            pos = right_x_line - CType(headerSize.Width, Integer)
+            pos = right_x_line - headerSize.Width
         End If
 
         Return pos

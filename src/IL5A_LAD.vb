@@ -743,18 +743,18 @@ Public Interface IL5A_LAD
                     , x_MonitorImg As Integer _
                       )
             ' The enum casts do not check range, so any integer is stored as given.
-            CmdNo = CType(x_CmdNo, Integer) '1.コマンド番号
+            CmdNo = x_CmdNo '1.コマンド番号
             CmdType = CType(x_CmdType, CommandType) '2.コマンドタイプ
-            GroupName = CType(x_GroupName, String) '3.グループ名称(左ボタン表示名）
-            GroupCmdName = CType(x_GroupCmdName, String) '4.グループ内コマンド名称
-            CmdSign = CType(x_CmdSign, String)  '5.コマンド記号
-            CmdName = CType(x_CmdName, String) '6.コマンド名称
-            CmdDisplaySign = CType(x_CmdDisplaySign, String) '7.コマンド表示記号
-            CmdImage = CType(x_CmdImage, Integer) '8.コマンドアイコン
+            GroupName = x_GroupName '3.グループ名称(左ボタン表示名）
+            GroupCmdName = x_GroupCmdName '4.グループ内コマンド名称
+            CmdSign = x_CmdSign  '5.コマンド記号
+            CmdName = x_CmdName '6.コマンド名称
+            CmdDisplaySign = x_CmdDisplaySign '7.コマンド表示記号
+            CmdImage = x_CmdImage '8.コマンドアイコン
             CmdPutType = CType(x_CmdPutType, InputOrOutPut) '9.コマンド使用状況
             UseCellNum = x_UseCellNum  '10.コマンド利用セル数
-            CmdStruct = CType(x_CmdStruct, String) '11.コマンド構造定義
-            RegTypeStruct = CType(x_RegTypeStruct, String) '12.レジスタタイプ構造定義
+            CmdStruct = x_CmdStruct '11.コマンド構造定義
+            RegTypeStruct = x_RegTypeStruct '12.レジスタタイプ構造定義
             SpecialProcess = CType(x_SpecialProcess, SpecialProcessNoBit) '13.コマンド特殊処理項目
             ' Any value other than 1 gives False; the same rule applies to the other flags below.
             If x_IsPublic = 1 Then '14.コマンドマスク
@@ -769,7 +769,7 @@ Public Interface IL5A_LAD
             Else
                 IsStandUpCmd = False
             End If
-            FloatChangeCmdNo = CType(x_FloatChangeCmdNo, Integer) '18.変更元コマンド番号(立ち上がり－立ち下がり変換用)
+            FloatChangeCmdNo = x_FloatChangeCmdNo '18.変更元コマンド番号(立ち上がり－立ち下がり変換用)
             If x_CanFloatChangeCmd = 1 Then '19.立ち下がり変化可否
                 CanFloatChangeCmd = True
             Else

@@ -738,8 +738,8 @@ Partial Public Class MDIParent
             _Parameter(cnt).Mark = Sign
             _Parameter(cnt).Unit = Unit
             _Parameter(cnt).DCUName = DCUName
-            _Parameter(cnt).upper = CDbl(upper)
-            _Parameter(cnt).lower = CDbl(lower)
+            _Parameter(cnt).upper = upper
+            _Parameter(cnt).lower = lower
 
             ret = PAR_GetType(_Parameter(cnt).No, ptype, DLLVersion)
             _Parameter(cnt).ParaType = ptype

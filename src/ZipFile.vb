@@ -230,7 +230,7 @@ Public Class ZipFile
         End If
         Dim offset As Integer = 3
         While i < index - 1
-            Dim tmp As ZipEntry = CType(zipEntries(i), ZipEntry)
+            Dim tmp As ZipEntry = zipEntries(i)
             offset += (30 + tmp.NameLength() + tmp.CompressedSize())
             i += 1
         End While
