@@ -394,12 +394,8 @@ Partial Public Module ConvertMethod
     End Function
 
     Public Function GetParaIndexByName(ByVal paraList() As IL5A_PAR.ParameterInfomation, ByVal keyName As String) As Integer
-        Dim ret As Integer = -1
-
         ' Returns the first matching entry, or -1 when there is none.
-        ret = Array.FindIndex(Of IL5A_PAR.ParameterInfomation)(paraList, Function(x) x.paraKeyName = keyName)
-
-        Return ret
+        Return Array.FindIndex(Of IL5A_PAR.ParameterInfomation)(paraList, Function(x) x.paraKeyName = keyName)
     End Function
 
     Public Function SetConvertSegData_PTN(ByRef ptnData As IL5A_STP.PatternData, _

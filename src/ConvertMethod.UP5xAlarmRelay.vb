@@ -158,8 +158,7 @@ Partial Public Module ConvertMethod
         Next
 
         ' An unmatched DREG yields a new default DConverterInfo, not Nothing.
-        Dim Conv As New DConverterInfo()
-        Return Conv
+        Return New DConverterInfo()
 
     End Function
 

@@ -1481,11 +1481,9 @@ Public Interface IL5A_Host
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Function GetLCIDToLanguage() As Integer
-            Dim language As Integer
             ' Keeps the low 8 bits. For example, 0x411 (ja-JP) gives 0x11, 0x409 (en-US) gives 9,
             ' and 0x804 gives 4, the same as LCID_zhCHS.
-            language = Me.GetLCID And &HFF
-            Return language
+            Return Me.GetLCID And &HFF
         End Function
         ''' <summary>
         ''' 0x00000411	Standard Japanese 	ja-JP

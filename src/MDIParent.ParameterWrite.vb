@@ -792,8 +792,7 @@ Partial Public Class MDIParent
             Return DataValue
         End If
 
-        Dim year As String = DataValue.Replace(",", ".")
-        Return year
+        Return DataValue.Replace(",", ".")
     End Function
     ''' <summary>
     ''' Every period becomes the current culture's decimal separator. Under a comma-decimal
@@ -803,8 +802,7 @@ Partial Public Class MDIParent
         If Not IsNumeric(DataValue) Then
             Return DataValue
         End If
-        Dim year As String = DataValue.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
-        Return year
+        Return DataValue.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
     End Function
 
 

@@ -1,9 +1,7 @@
 Public Module StringCheck
     Public Function GetByteCount(ByVal CheckString As String) As Integer
-        Dim Result As Integer
         Dim Encoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
-        Result = Encoding.GetByteCount(CheckString)
-        Return Result
+        Return Encoding.GetByteCount(CheckString)
     End Function
 
     Public Function IsZenkaku(ByVal CheckString As String) As Boolean
