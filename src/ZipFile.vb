@@ -169,9 +169,9 @@ Public Class ZipFile
         ' Entries sit back to back from offset 3, each taking a 30-byte local header, its name
         ' and its compressed data. Names of 9 and 11 bytes with 100 and 200 compressed bytes
         ' put entry 2 at 3+139+241=383.
-        Dim offset As Long = 3
+        Dim offset As Long = ZipConstants.PrefixSize
         While i < index
-            offset += (30 + zipEntries(i).NameLength() + zipEntries(i).CompressedSize())
+            offset += (ZipConstants.LocalHeaderSize + zipEntries(i).NameLength() + zipEntries(i).CompressedSize())
             i += 1
         End While
         ' The writer runs before RemoveAt, while zipEntries(index) still holds the entry being
@@ -228,10 +228,10 @@ Public Class ZipFile
         If index > zipEntries.Count Then
             Return -1
         End If
-        Dim offset As Integer = 3
+        Dim offset As Integer = ZipConstants.PrefixSize
         While i < index - 1
             Dim tmp As ZipEntry = zipEntries(i)
-            offset += (30 + tmp.NameLength() + tmp.CompressedSize())
+            offset += (ZipConstants.LocalHeaderSize + tmp.NameLength() + tmp.CompressedSize())
             i += 1
         End While
         Return offset
