@@ -252,7 +252,7 @@ Public Class GreenPattern
             .lPIDno = 0
             .lTime = 0
             .lTMRT = 0
-            .uEvent = New typePatternEvent(7) {}
+            .uEvent = New typePatternEvent(TYPE_PATTERN_EVENT_NUMBER - 1) {}
             For no = 0 To .uEvent.Length - 1
                 .uEvent(no).lA = 0
                 .uEvent(no).lB = 0
