@@ -375,22 +375,22 @@ Partial Public Class MDIParent
                 ' UT520 always maps to system 5, whatever the series digit is.
                 Case "UT520-"
                     'UT520
-                    lSystem = 5
+                    lSystem = UT520_0n
                     Select Case modelMainCPU
                         Case 0
-                            lOption = 121
+                            lOption = UT520_n0
                         Case 7
-                            lOption = 34427
+                            lOption = UT520_n7
                         Case 8
-                            lOption = 36473
+                            lOption = UT520_n8
                     End Select
                     Select Case modelMainCPU
                         Case 0
-                            lOption = 121
+                            lOption = UT520_n0
                         Case 7
-                            lOption = 34427
+                            lOption = UT520_n7
                         Case 8
-                            lOption = 36473
+                            lOption = UT520_n8
                         Case 1, 2, 3, 4, 5, 6
                     End Select
                 Case "UT550-"
@@ -399,40 +399,40 @@ Partial Public Class MDIParent
                         ' Each step in the series digit adds 32 to lSystem: 6, 38, 70. UP550
                         ' follows the same pattern with 7, 39, 71.
                         Case 0
-                            lSystem = 6
+                            lSystem = UT550_0n
                         Case 1
-                            lSystem = 38
+                            lSystem = UT550_1n
                         Case 2
-                            lSystem = 70
+                            lSystem = UT550_2n
                     End Select
 
                     Select Case modelMainCPU
                         Case 0
-                            lOption = 121
+                            lOption = UT550_n0
                         Case 1
-                            lOption = 34427
+                            lOption = UT550_n1
                         Case 2
-                            lOption = 35451
+                            lOption = UT550_n2
                         Case 3
-                            lOption = 38009
+                            lOption = UT550_n3
                         Case 4
-                            lOption = 39545
+                            lOption = UT550_n4
                     End Select
                 Case "UP550-"
                     'UP550
                     Select Case modelSeries
                         Case 0
-                            lSystem = 7
+                            lSystem = UP550_0n
                         Case 1
-                            lSystem = 39
+                            lSystem = UP550_1n
                         Case 2
-                            lSystem = 71
+                            lSystem = UP550_2n
                     End Select
                     Select Case modelMainCPU
                         Case 0
-                            lOption = 121
+                            lOption = UP550_n0
                         Case 1
-                            lOption = 33403
+                            lOption = UP550_n1
                     End Select
             End Select
             _OldData.lData = Read_Normal.lINFO
