@@ -49,13 +49,13 @@ Public Class LAD_Base
         Dim col As Integer
 
         '命令が有る行か（有る場合、処理を抜ける）
-        For col = 0 To 10
+        For col = 0 To IL5A_LAD.L5A_DataLadder.LADDER_COL_COUNT - 1
             '命令行の有無を判定。命令が存在した場合は対象とする。
-            If ((LadCampasData.CellInfo(row, col).commandNo <> 0) And (LadCampasData.CellInfo(row, col).commandNo <> 8)) Then Return True
+            If ((LadCampasData.CellInfo(row, col).commandNo <> CommandNoList.None) And (LadCampasData.CellInfo(row, col).commandNo <> CommandNoList.Comment)) Then Return True
         Next
 
         '命令の存在しない行に、線が存在するか判定。
-        For col = 0 To 10
+        For col = 0 To IL5A_LAD.L5A_DataLadder.LADDER_COL_COUNT - 1
             'Or線が存在する場合
             If LadCampasData.CellInfo(row, col).isUpLine = True Then Return True
             If LadCampasData.CellInfo(row, col).isDownLine = True Then Return True
@@ -338,9 +338,9 @@ Public Class LAD_Base
         If IsConteainsORLine AndAlso (TargetCellInfo.isUpLine Or TargetCellInfo.isDownLine) Then Return True
 
         ' Command 1 (ConnectLine) counts as a command only when isContainsLine is set.
-        If Not isContainsLine AndAlso TargetCellInfo.commandNo = 1 Then Return False
+        If Not isContainsLine AndAlso TargetCellInfo.commandNo = CommandNoList.ConnectLine Then Return False
 
-        If TargetCellInfo.commandNo = 0 Then Return False
+        If TargetCellInfo.commandNo = CommandNoList.None Then Return False
 
         Return True
     End Function
