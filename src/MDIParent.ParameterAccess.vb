@@ -513,9 +513,9 @@ Partial Public Class MDIParent
             If (specialValue = 1) Then
                 ' Codes 1, 2, 13, 14 and 19 map a zero to the tokens OFF, AUTO, OFF, "-" and R
                 ' respectively (see ZeroDataChange).
-                ZeroDataChange(0, dispValue, writeData)
+                ZeroDataChange(IL5A_Host.ZeroValue.OFF, dispValue, writeData)
             ElseIf (specialValue = 2) Then
-                ZeroDataChange(1, dispValue, writeData)
+                ZeroDataChange(IL5A_Host.ZeroValue.AUTO, dispValue, writeData)
             ElseIf (specialValue = 3) Then
                 'CompileParaの16進表示から来るコード
                 If hexFlg = True Or Not IsNumeric(dispValue) Then
@@ -552,7 +552,7 @@ Partial Public Class MDIParent
                 TimeFormatChange(Integer.Parse(stringPRO_TMU), dispValue, writeData, errorFlg)
             ElseIf (specialValue = 13) Then   'OFFと00：00表記 モード13
                 'OFFが押された場合 その場で終了する 
-                ZeroDataChange(0, dispValue, writeData)
+                ZeroDataChange(IL5A_Host.ZeroValue.OFF, dispValue, writeData)
                 ' A zero entry has already become OFF with writeData "0" at this point, so the
                 ' time conversion is skipped. Code 14 does the same with "-".
                 If dispValue.Equals("OFF") Then
@@ -566,7 +566,7 @@ Partial Public Class MDIParent
                 TimeFormatChange(Integer.Parse(stringPRO_TMU), dispValue, writeData, errorFlg)
             ElseIf (specialValue = 14) Then
                 'DispValue はディスプレイへの数値　writeDataがDLLへの数値
-                ZeroDataChange(2, dispValue, writeData)
+                ZeroDataChange(IL5A_Host.ZeroValue.HYPHEN, dispValue, writeData)
                 If dispValue.Equals("-") Then
                     Exit Sub
                 End If
@@ -592,7 +592,7 @@ Partial Public Class MDIParent
                     dispValue = dispValue.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
                 End If
             ElseIf (specialValue = 19) Then
-                ZeroDataChange(3, dispValue, writeData)
+                ZeroDataChange(IL5A_Host.ZeroValue.R, dispValue, writeData)
             End If
         End If
     End Sub
@@ -663,13 +663,13 @@ Partial Public Class MDIParent
     Private Sub ZeroDataChange(ByVal changeMode As Integer, ByRef dispValue As String, ByRef writeData As String)
         Dim dispzero As String = ""
 
-        If (changeMode = 0) Then
+        If (changeMode = IL5A_Host.ZeroValue.OFF) Then
             dispzero = "OFF"
-        ElseIf (changeMode = 1) Then
+        ElseIf (changeMode = IL5A_Host.ZeroValue.AUTO) Then
             dispzero = "AUTO"
-        ElseIf (changeMode = 2) Then
+        ElseIf (changeMode = IL5A_Host.ZeroValue.HYPHEN) Then
             dispzero = "-"
-        ElseIf (changeMode = 3) Then
+        ElseIf (changeMode = IL5A_Host.ZeroValue.R) Then
             dispzero = "R"
         End If
 
