@@ -2002,49 +2002,49 @@ Public Interface IL5A_Host
             resource = New NeptuneResource
             ' All parsing happens before the table is touched. So a throw from CInt or from the
             ' hex conversion below leaves _Items and both hash tables as they were.
-            resource.Index = CInt(values(0))
-            resource.Mark = values(1)
-            resource.IsVisibleTree_Parameter = CInt(values(2))
-            resource.IsVisibleTree_LadderLD = CInt(values(3))
-            resource.IsVisibleTree_LadderST = CInt(values(4))
-            resource.IsVisibleTree_Debug = CInt(values(5))
-            resource.IsVisibleTree_Monitor = CInt(values(6))
-            resource.IsVisibleTree_Profile = CInt(values(7))
-            resource.Name = values(8)
-            resource.KeyName = values(9)
-            resource.RefleshParameter = CInt(values(10))
-            resource.CanRead = CInt(values(11))
-            resource.CanWrite = CInt(values(12))
-            resource.BitSource_KeyName = values(13)
-            resource.Bit = CInt(values(14))
-            resource.DCUName = values(15)
-            resource.DRegisterAddress = CInt(values(16))
-            resource.CanReadDRegister = CInt(values(17))
-            resource.CanWriteDRegister = CInt(values(18))
-            resource.AccessType = CInt(values(19))
-            resource.RegisterCount = CInt(values(20))
-            resource.IRelayAddress = CInt(values(21))
-            resource.CanReadIRelay = CInt(values(22))
-            resource.CanWriteIRelay = CInt(values(23))
+            resource.Index = CInt(values(ResourceItem.Index))
+            resource.Mark = values(ResourceItem.Mark)
+            resource.IsVisibleTree_Parameter = CInt(values(ResourceItem.IsVisibleTree_Parameter))
+            resource.IsVisibleTree_LadderLD = CInt(values(ResourceItem.IsVisibleTree_LadderLD))
+            resource.IsVisibleTree_LadderST = CInt(values(ResourceItem.IsVisibleTree_LadderST))
+            resource.IsVisibleTree_Debug = CInt(values(ResourceItem.IsVisibleTree_Debug))
+            resource.IsVisibleTree_Monitor = CInt(values(ResourceItem.IsVisibleTree_Monitor))
+            resource.IsVisibleTree_Profile = CInt(values(ResourceItem.IsVisibleTree_Profile))
+            resource.Name = values(ResourceItem.Name)
+            resource.KeyName = values(ResourceItem.KeyName)
+            resource.RefleshParameter = CInt(values(ResourceItem.RefleshParameter))
+            resource.CanRead = CInt(values(ResourceItem.CanRead))
+            resource.CanWrite = CInt(values(ResourceItem.CanWrite))
+            resource.BitSource_KeyName = values(ResourceItem.BitSource_KeyName)
+            resource.Bit = CInt(values(ResourceItem.Bit))
+            resource.DCUName = values(ResourceItem.DCUName)
+            resource.DRegisterAddress = CInt(values(ResourceItem.DRegisterAddress))
+            resource.CanReadDRegister = CInt(values(ResourceItem.CanReadDRegister))
+            resource.CanWriteDRegister = CInt(values(ResourceItem.CanWriteDRegister))
+            resource.AccessType = CInt(values(ResourceItem.AccessType))
+            resource.RegisterCount = CInt(values(ResourceItem.RegisterCount))
+            resource.IRelayAddress = CInt(values(ResourceItem.IRelayAddress))
+            resource.CanReadIRelay = CInt(values(ResourceItem.CanReadIRelay))
+            resource.CanWriteIRelay = CInt(values(ResourceItem.CanWriteIRelay))
             resource.LowSelection = 0
             ' Field 25 alone tolerates bad text. Anything Integer.TryParse rejects, such as an
             ' empty field, leaves LowSelection at 0.
-            If Integer.TryParse(values(25), lowSelectionValue) Then
+            If Integer.TryParse(values(ResourceItem.Low_Selection), lowSelectionValue) Then
                 resource.LowSelection = lowSelectionValue
             End If
             resource.Attr = 0
             Dim attrText As String
             ' Field 26 is hex, with or without a leading 0x, so "0x2000" and "2000" both give
             ' 8192. An empty field leaves Attr at 0, but any non-hex text throws FormatException.
-            If Not String.IsNullOrEmpty(values(26)) Then
-                attrText = values(26).Replace("0x", String.Empty)
+            If Not String.IsNullOrEmpty(values(ResourceItem.Attr)) Then
+                attrText = values(ResourceItem.Attr).Replace("0x", String.Empty)
                 resource.Attr = Convert.ToInt32(attrText, 16)
             End If
             selections = Nothing
             ' Field 24 lists the choices separated by @, with single quotes removed first. An
             ' empty field leaves SelectionDisp as Nothing, not an empty array.
-            If Not String.IsNullOrEmpty(values(24)) Then
-                selections = Split(values(24).Replace("'", String.Empty), "@")
+            If Not String.IsNullOrEmpty(values(ResourceItem.SelectionDisp)) Then
+                selections = Split(values(ResourceItem.SelectionDisp).Replace("'", String.Empty), "@")
             End If
             resource.SelectionDisp = selections
             isAdded = False
