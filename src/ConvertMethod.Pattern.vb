@@ -638,11 +638,11 @@ Partial Public Module ConvertMethod
         If greenEventTime.lA <> -1 Then
             ' -1 in lA or lB means unset and leaves the slot as it is. SegTime(0) is the
             ' on-time and SegTime(1) the off-time.
-            eventList.TimeEvent(greenEventTime.lNo - 1).SegTime(0) = greenEventTime.lA
+            eventList.TimeEvent(greenEventTime.lNo - 1).SegTime(SegTimeEvent.SegTimeType.OnTime) = greenEventTime.lA
         End If
 
         If greenEventTime.lB <> -1 Then
-            eventList.TimeEvent(greenEventTime.lNo - 1).SegTime(1) = greenEventTime.lB
+            eventList.TimeEvent(greenEventTime.lNo - 1).SegTime(SegTimeEvent.SegTimeType.OffTime) = greenEventTime.lB
         End If
     End Sub
 
@@ -715,8 +715,8 @@ Partial Public Module ConvertMethod
             retData(i).Initialize()
         Next
 
-        For i As Integer = 0 To 1
-            For j As Integer = 0 To 15
+        For i As Integer = 0 To SegTimeEvent.SegTimeType.MaxSegTimeType - 1
+            For j As Integer = 0 To SegTimeEventList.EventMaxCount - 1
                 '同じイベント行のすべてのセグメント切り替え点を設定
                 is_Over = False
                 current_Time = 0
@@ -762,7 +762,7 @@ Partial Public Module ConvertMethod
         Dim paraName()() As String = GetSegEventParaName_PTN()
         Dim startStatus As Integer
 
-        For i As Integer = 0 To 15
+        For i As Integer = 0 To SegTimeEventList.EventMaxCount - 1
             startStatus = 0
 
             For j As Integer = 0 To baseSegList.Length - 1
@@ -782,21 +782,21 @@ Partial Public Module ConvertMethod
                                 ByVal eventTime As SegTimeEvent, _
                                 ByVal timeKeyName() As String)
         '[ 0/1列目、2/3列目、...、14/15列目の設定]
-        If -1 < eventTime.SegTime(0) Then
+        If -1 < eventTime.SegTime(SegTimeEvent.SegTimeType.OnTime) Then
             ' An on-time of 0 is not written as a time. It becomes a start state of 1. The off
             ' check runs after it, so if both are 0 the segment starts off.
-            If 0 = eventTime.SegTime(0) Then
+            If 0 = eventTime.SegTime(SegTimeEvent.SegTimeType.OnTime) Then
                 startState = 1
             Else
-                SetParaDataByKeyName(segData.paramInfo, timeKeyName(0), eventTime.SegTime(0).ToString)
+                SetParaDataByKeyName(segData.paramInfo, timeKeyName(0), eventTime.SegTime(SegTimeEvent.SegTimeType.OnTime).ToString)
             End If
         End If
 
-        If -1 < eventTime.SegTime(1) Then
-            If 0 = eventTime.SegTime(1) Then
+        If -1 < eventTime.SegTime(SegTimeEvent.SegTimeType.OffTime) Then
+            If 0 = eventTime.SegTime(SegTimeEvent.SegTimeType.OffTime) Then
                 startState = 0
             Else
-                SetParaDataByKeyName(segData.paramInfo, timeKeyName(1), eventTime.SegTime(1).ToString)
+                SetParaDataByKeyName(segData.paramInfo, timeKeyName(1), eventTime.SegTime(SegTimeEvent.SegTimeType.OffTime).ToString)
             End If
         End If
 
@@ -810,17 +810,17 @@ Partial Public Module ConvertMethod
         'イベント30は初期値に戻った際に自動削除される
         '初期値に戻った際は常に0スタートと考える
         '値が変わるタイミングはoffタイミングに依存する
-        If -1 < eventTime(0) Then
+        If -1 < eventTime(SegTimeEvent.SegTimeType.OnTime) Then
             ' Sets the start state of the next segment. If an on-time is set and the off-time
             ' comes before it, or the off-time is -1, the next segment starts on. Example: on
             ' 40 and off 10 gives 1; on 10 and off 40 gives 0. With only an off-time the next
             ' start is 0. With neither, the state is unchanged.
-            If eventTime(1) < eventTime(0) Then
+            If eventTime(SegTimeEvent.SegTimeType.OffTime) < eventTime(SegTimeEvent.SegTimeType.OnTime) Then
                 retStartState = 1
             Else
                 retStartState = 0
             End If
-        ElseIf -1 < eventTime(1) Then
+        ElseIf -1 < eventTime(SegTimeEvent.SegTimeType.OffTime) Then
             retStartState = 0
         End If
 
