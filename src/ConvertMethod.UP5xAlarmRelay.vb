@@ -151,9 +151,9 @@ Partial Public Module ConvertMethod
         If IsNothing(ConvertTable) Then
             Return New DConverterInfo()
         End If
-        For ConvTable As Integer = 0 To ConvertTable.Count - 1
-            If ConvertTable(ConvTable).DREG = DREG Then
-                Return ConvertTable(ConvTable)
+        For i As Integer = 0 To ConvertTable.Count - 1
+            If ConvertTable(i).DREG = DREG Then
+                Return ConvertTable(i)
             End If
         Next
 
@@ -306,13 +306,13 @@ Partial Public Module ConvertMethod
         Dim ConvNum As Integer = -1
         Dim No As Integer = 0
         'UP550Ver3.30 _Indicator追加対応_Update_Start</comment_20171212_add>
-        For Convert As Integer = 0 To ConvertTable.Count - 1
+        For i As Integer = 0 To ConvertTable.Count - 1
             ' The first row with a matching IRELAY wins, and later duplicates are ignored.
-            If ConvertTable(Convert).IRELAY = settingData Then
+            If ConvertTable(i).IRELAY = settingData Then
                 'UP550Ver3.30 _Indicator追加対応_Update_End
-                ConvNum = ConvertTable(Convert).IConvNum
+                ConvNum = ConvertTable(i).IConvNum
                 'UP550Ver3.30 _Indicator追加対応_Update_Start</comment_20171212_add>
-                No = GetIRelayNoByKeyName(ConvertTable(Convert).KeyName, SystemData)
+                No = GetIRelayNoByKeyName(ConvertTable(i).KeyName, SystemData)
                 'UP550Ver3.30 _Indicator追加対応_Update_End
                 Exit For
 
