@@ -346,8 +346,7 @@ Partial Public Class MDIParent
     ''' <param name="CancelErrMsg"></param>
     ''' <remarks></remarks>
     Private Sub WritePtnDataDLL(ByVal PARA_VER As String, ByRef paraData As IL5A_STP.L5A_DataStep, Optional ByVal CancelErrMsg As Boolean = False)
-        ' Any exception stops the remaining patterns from being written and is not reported to the
-        ' caller.
+        ' Any exception stops the remaining patterns from being written and reaches the caller.
         Try
             Dim MinMaxOverwriteCheck As New DoubleWriteParamList
             Dim PtnNo, i As Integer
@@ -383,7 +382,7 @@ Partial Public Class MDIParent
                 Next i
             Next
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
