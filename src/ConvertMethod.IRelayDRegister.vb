@@ -257,8 +257,7 @@ Partial Public Module ConvertMethod
                     '' Get Value
                     Paraname_dreg = String.Empty
                     ' The last digit of CheckNum picks the parameter name, so 601 maps to
-                    ' PNO_CS1_DISP_SEL and 605 to PNO_CS5_DISP_SEL. A last digit of 0 or 6 to 9
-                    ' falls outside DRegName.
+                    ' PNO_CS1_DISP_SEL and 605 to PNO_CS5_DISP_SEL.
                     Host.PAR_GetParameter(DRegName(CheckNum Mod 10 - 1), Paraname_dreg, "", IL5A_Host.DLLType.None)
 
                     '' Set ErrorInfo
