@@ -495,9 +495,10 @@ Public Class ErrorDialog
 
             data_y = stringLineYPosion + (stringFont_size * data_len)
 
-            ' A record is printed only if its whole block ends above footerStart. Otherwise it is
-            ' left, with data_index unchanged, for the next page.
-            If footerStart > data_y Or data_index > max_data - 1 Then
+            ' A record is printed only if its whole block ends above footerStart, or if it is the
+            ' first on the page, which no page would hold whole. Otherwise it is left, with
+            ' data_index unchanged, for the next page.
+            If footerStart > data_y Or stringLineYPosion = headerEnd + stringFont_size * _rowNum Then
 
                 ' Inside records, the first, third and fifth columns are right-aligned and the
                 ' others left-aligned. The headings are centred.

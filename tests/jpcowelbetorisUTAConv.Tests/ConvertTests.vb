@@ -83,6 +83,36 @@ Public Class ConvertTests
             Assert.True(IO.File.GetLastWriteTime(IO.Path.Combine(settings.FolderInfo.TempFolder, name)) > started, name)
         Next
     End Sub
+    ''' <summary>
+    ''' Takes the document from the print dialog, cancels it, and prints up to ten pages through the
+    ''' handlers the program joined to the document, as a printer would; Mono prints only to an
+    ''' installed printer.
+    ''' </summary>
+    <Fact>
+    Public Sub ErrorListRecordTallerThanAPageIsPrintedOnce()
+        Dim csv As String = IO.Path.Combine(NewFolder(), "loop_1.csv")
+        IO.File.WriteAllText(csv, "NO,a,b,c,d,e" & vbCrLf & "1,SP," & New String("9"c, 3000) & ",SP,0,x" & vbCrLf & "2,SP,1,SP,0,x" & vbCrLf)
+        Dim document As Drawing.Printing.PrintDocument = Nothing
+        Using dialog As New ErrorDialog With {.csvPath = csv, .filePath = "loop.5td"}
+            dialog.Show()
+            Using robot As New DialogRobot(Sub(f)
+                                               document = CType(f.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), PrintDialog).Document
+                                               f.DialogResult = DialogResult.Cancel
+                                           End Sub)
+                CType(dialog.Controls.Find("ButtonPrint", True)(0), Button).PerformClick()
+            End Using
+            Dim pages As Integer = 0
+            Dim page As Drawing.Printing.PrintPageEventArgs
+            Using paper As New Drawing.Bitmap(850, 1100), graphics As Drawing.Graphics = Drawing.Graphics.FromImage(paper)
+                Do
+                    page = New Drawing.Printing.PrintPageEventArgs(graphics, New Drawing.Rectangle(0, 0, 850, 1060), New Drawing.Rectangle(0, 0, 850, 1100), Nothing)
+                    GetType(Drawing.Printing.PrintDocument).GetMethod("OnPrintPage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(document, {page})
+                    pages += 1
+                Loop While page.HasMorePages AndAlso pages < 10
+            End Using
+            Assert.Equal(2, pages)
+        End Using
+    End Sub
     <Fact>
     Public Sub FileWhoseModelDoesNotMatchItsExtensionIsRefused()
         Dim folder As String = NewFolder()
