@@ -131,13 +131,11 @@ Public Class GreenPattern
 
     ''' <summary>
     ''' The header is read through FileGet, then the whole file is loaded again as bytes to decode
-    ''' segments by offset.
+    ''' segments by offset into listSegment.
     ''' </summary>
-    Public Function ReadNormalFile(ByVal Path As String, ByRef ReadData_Pat As typeNormalPatternFile) As Boolean
+    Public Function ReadNormalFile(ByVal Path As String, ByRef ReadData_Pat As typeNormalPatternFile, ByRef listSegment As ArrayList) As Boolean
 
         Dim Success As Boolean = False
-
-        Dim listSegment As New ArrayList
 
         Try
             ' This overload rethrows, so a failed read ends in the Catch below and returns False.
